@@ -1,0 +1,204 @@
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+
+Partial Public Class DataGridCommands
+    Inherits Control
+
+    ''' <summary>
+    ''' Writes each editor in the edited grid row into the matching column of SourceTable. Failures
+    ''' are swallowed: a failure inside a cell skips only that cell, and any other failure ends the
+    ''' method quietly.
+    ''' </summary>
+    Public Sub UpdateRow(ByVal SourceTable As DataTable, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
+        'puts into it values from editing fields
+        Try
+            Dim objService As CommandService
+            Dim strText As String = objService.ReturnText(SourceTable, e)
+            ' When the first marker is absent, the method ends without writing anything.
+            If InStr(strText, ReadResource("System.DataGrid").Text) > 0 Then
+                strText = Mid(strText, InStr(strText, ReadResource("System.Data.DataSet").Text) + 5)
+                ' The row index is the integer found between the point five characters past the
+                ' second marker and the third marker, less 2. A non-numeric result throws to the
+                ' outer handler, and nothing is written.
+                Dim intRowNumber As Integer = CType(Mid(strText, 1, InStr(strText, ReadResource("System.Data.DataTable").Text) - 1), Integer) - 2
+                Dim dataSetReady As DataSet = ReadResource()
+
+                Dim intTemp As Integer
+                ' intTemp is both the cell index and the table index in dataSetReady, so that set
+                ' must hold one table per grid cell, in the same order. Each table's name carries
+                ' the editor kind, and its Rows(0) "DataField" names the target column. A missing
+                ' table throws to the outer handler and stops the loop.
+                For intTemp = 0 To CType(e.Item, TableRow).Cells.Count - 1
+                    If InStr(dataSetReady.Tables(intTemp).TableName, "TEXTBOX" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            ' controlToEdit is late-bound as Object, so Text, txtBox and
+                            ' SelectedItem are resolved at run time. A member the editor lacks
+                            ' throws, and only that cell is skipped.
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            ' An empty editor writes DBNull rather than an empty string.
+                            If controlToEdit.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = controlToEdit.Text
+                            End If
+                        Catch err As Exception
+                        End Try
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "NUMERIC" & ReadResource(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTFRACTIONS" & ReadResource(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTEDIT" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            If controlToEdit.txtBox.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                ' The text is stored as it is, and the column's own type converts
+                                ' it. A failed conversion leaves the column unchanged.
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = controlToEdit.txtBox.Text
+                            End If
+                        Catch err As Exception
+                        End Try
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DROPDOWN" & ReadResource(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "UPDOWN" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            ' With nothing selected, SelectedItem is Nothing and the cell is
+                            ' skipped. Emptiness is judged on the displayed Text, but the stored
+                            ' value is the item's Value.
+                            If controlToEdit.SelectedItem.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = controlToEdit.SelectedItem.Value
+                            End If
+                        Catch err As Exception
+                        End Try
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATEPICKER" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            If controlToEdit.txtBox.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                Dim dateSaveValue As Date
+                                Dim dateCurrentValue As Date
+                                ' The stored value supplies what the editor does not show: the
+                                ' time of day for date formats, and the date for time formats. A
+                                ' null or non-date cell makes Convert.ToDateTime throw, so Now is
+                                ' used instead.
+                                Try
+                                    dateCurrentValue = Convert.ToDateTime(SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")))
+                                Catch ex As Exception
+                                    dateCurrentValue = Now
+                                End Try
+                                Try
+                                    Dim strTemp As String
+                                    ' The tag from position 2 onward names the format. A name not
+                                    ' listed below leaves dateSaveValue at the Date default, and
+                                    ' that default is then written.
+                                    strTemp = controlToEdit.Attributes.item("tag").ToString.Substring(2)
+                                    If strTemp = "MMDDYYYY" Then
+                                        ' Substring(6) takes the rest of the text, so a year of
+                                        ' any length is accepted. The strings convert implicitly
+                                        ' to Integer.
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "MMDDYY" Then
+                                        ' The tag's first two characters are read as an integer
+                                        ' offset added to the current year. A two-digit year
+                                        ' greater than that sum goes in the 1900s; any other goes
+                                        ' in the 2000s. Month is read from positions 0–1, day from
+                                        ' 3–4 and year from 6–7.
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "DDMMYYYY" Then
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "DDMMYY" Then
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "YYYYMMDD" Then
+                                        ' The year is read from positions 0–3, the month from 5–6
+                                        ' and the day from 8–9.
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(0, 4), controlToEdit.txtBox.Text.Substring(5, 2), controlToEdit.txtBox.Text.Substring(8, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    End If
+                                Catch err As Exception
+                                    ' Any parse or range failure keeps the stored value (or Now)
+                                    ' rather than clearing the column.
+                                    dateSaveValue = dateCurrentValue
+                                End Try
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = dateSaveValue
+                            End If
+                        Catch err As Exception
+                        End Try
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATETIME" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            If controlToEdit.txtBox.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                Dim dateSaveValue As Date
+                                Dim dateCurrentValue As Date
+
+                                Try
+                                    dateCurrentValue = Convert.ToDateTime(SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")))
+                                Catch ex As Exception
+                                    dateCurrentValue = Now
+                                End Try
+
+                                Try
+                                    Dim strTemp As String
+                                    strTemp = controlToEdit.Attributes.item("tag").ToString.Substring(2)
+                                    If strTemp = "MMDDYYYY" Then
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "MMDDYY" Then
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "DDMMYYYY" Then
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "DDMMYY" Then
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "YYYYMMDD" Then
+                                        dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(0, 4), controlToEdit.txtBox.Text.Substring(5, 2), controlToEdit.txtBox.Text.Substring(8, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                    ElseIf strTemp = "HHMM12" Then
+                                        Dim AmPm As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(1)
+                                        Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
+                                        ' Controls(1) is the AM/PM selector, and index 1 adds 12,
+                                        ' so "07:30" gives 19:30. "12" with index 1 gives hour 24,
+                                        ' which New Date rejects, so the stored value is kept.
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Second)
+                                    ElseIf strTemp = "HHMM24" Then
+                                        Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
+                                        ' The HHMM formats keep the stored seconds, while the
+                                        ' HHMMSS formats read seconds from position 6 onward.
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Second)
+                                    ElseIf strTemp = "HHMMSS12" Then
+                                        Dim AmPm As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(1)
+                                        Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(6))
+                                    ElseIf strTemp = "HHMMSS24" Then
+                                        Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(6))
+                                    End If
+                                Catch err As Exception
+                                    dateSaveValue = dateCurrentValue
+                                End Try
+
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = dateSaveValue
+                            End If
+                        Catch err As Exception
+                        End Try
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "COMBOBOX" & ReadResource(resourceKey, True).Text) > 0 Then
+                        Try
+                            Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
+                            If controlToEdit.txtBox.Text = String.Empty Then
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = Convert.DBNull
+                            Else
+                                SourceTable.Rows(intRowNumber).Item(dataSetReady.Tables(intTemp).Rows(0).Item("DataField")) = controlToEdit.txtBox.Text
+                            End If
+                        Catch err As Exception
+                        End Try
+                    End If
+                Next intTemp
+                ' This is only reached when every cell has been tried. It marks all rows
+                ' Unchanged, so a data adapter run afterwards finds no pending changes for these
+                ' edits.
+                SourceTable.AcceptChanges()
+            End If
+        Catch err As Exception
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,1013 @@
+Imports System.Drawing
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+
+Partial Public Class DatePickerColumn
+    Inherits DataGridColumn
+
+    Private m_DataField As String = ""
+    Private m_ForeColor As System.Drawing.Color = System.Drawing.Color.Empty
+    Private m_BackColor As System.Drawing.Color = System.Drawing.Color.Empty
+    Private m_BorderColor As System.Drawing.Color = System.Drawing.Color.Empty
+    Private m_BorderStyle As System.Web.UI.WebControls.BorderStyle = System.Web.UI.WebControls.BorderStyle.None
+    Private m_Height As Unit = Unit.Empty
+    Private m_MaxLength As Integer = 0
+    Private m_Rows As Integer = 0
+    Private m_TextMode As TextBoxMode = TextBoxMode.SingleLine
+    Private m_ToolTip As String = String.Empty
+    Private m_Width As Unit = Unit.Empty
+    Private m_Enabled As Boolean = True
+    Private m_ReadOnlyBox As Boolean = False
+    Private m_VisibleBox As Boolean = True
+    Private m_Wrap As Boolean = True
+    Private m_FontBold As Boolean = False
+    Private m_FontItalic As Boolean = False
+    Private m_FontOverline As Boolean = False
+    Private m_FontStrikeout As Boolean = False
+    Private m_FontUnderline As Boolean = False
+    Private m_FontName As String = Nothing
+    Private m_FontSize As FontUnit = FontUnit.Point(0)
+    Private m_ButtonWidth As Integer = 14
+    Private m_YearGreater As Integer = 30 'default value for yearGreaterThanPresentYear.
+    Private m_Delimiter As String = "/"
+    Private m_Format As DateFormats = DateFormats.MMDDYYYY
+    Private m_ErrMessageVisible As Boolean = True
+    Public ErrMsg As String = ""
+
+    Public Property DataField() As String
+        Get
+            Return Me.m_DataField
+        End Get
+        Set(ByVal value As String)
+            Me.m_DataField = value
+        End Set
+    End Property
+
+    Public Property ForeColor() As System.Drawing.Color
+        Get
+            Return Me.m_ForeColor
+        End Get
+        Set(ByVal Value As System.Drawing.Color)
+            Me.m_ForeColor = Value
+        End Set
+    End Property
+
+    Public Property BackColor() As System.Drawing.Color
+        Get
+            Return Me.m_BackColor
+        End Get
+        Set(ByVal Value As System.Drawing.Color)
+            Me.m_BackColor = Value
+        End Set
+    End Property
+
+    Public Property BorderColor() As System.Drawing.Color
+        Get
+            Return Me.m_BorderColor
+        End Get
+        Set(ByVal Value As System.Drawing.Color)
+            Me.m_BorderColor = Value
+        End Set
+    End Property
+
+    Public Property BorderStyle() As System.Web.UI.WebControls.BorderStyle
+        Get
+            Return Me.m_BorderStyle
+        End Get
+        Set(ByVal Value As System.Web.UI.WebControls.BorderStyle)
+            Me.m_BorderStyle = Value
+        End Set
+    End Property
+
+    Public Property Height() As Unit
+        Get
+            Return Me.m_Height
+        End Get
+        Set(ByVal Value As Unit)
+            Me.m_Height = Value
+        End Set
+    End Property
+
+    Public Property MaxLength() As Integer
+        Get
+            Return Me.m_MaxLength
+        End Get
+        Set(ByVal Value As Integer)
+            Me.m_MaxLength = Value
+        End Set
+    End Property
+
+    Public Property Rows() As Integer
+        Get
+            Return Me.m_Rows
+        End Get
+        Set(ByVal Value As Integer)
+            Me.m_Rows = Value
+        End Set
+    End Property
+
+    Public Property TextMode() As System.Web.UI.WebControls.TextBoxMode
+        Get
+            Return Me.m_TextMode
+        End Get
+        Set(ByVal Value As System.Web.UI.WebControls.TextBoxMode)
+            Me.m_TextMode = Value
+        End Set
+    End Property
+
+    Public Property ToolTip() As String
+        Get
+            Return Me.m_ToolTip
+        End Get
+        Set(ByVal Value As String)
+            Me.m_ToolTip = Value
+        End Set
+    End Property
+
+    Public Property Width() As Unit
+        Get
+            Return Me.m_Width
+        End Get
+        Set(ByVal Value As Unit)
+            Me.m_Width = Value
+        End Set
+    End Property
+
+    Public Property Enabled() As Boolean
+        Get
+            Return Me.m_Enabled
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_Enabled = Value
+        End Set
+    End Property
+
+    Public Property ReadOnlyBox() As Boolean
+        Get
+            Return Me.m_ReadOnlyBox
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_ReadOnlyBox = Value
+        End Set
+    End Property
+
+    Public Property VisibleBox() As Boolean
+        Get
+            Return Me.m_VisibleBox
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_VisibleBox = Value
+        End Set
+    End Property
+
+    Public Property Wrap() As Boolean
+        Get
+            Return Me.m_Wrap
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_Wrap = Value
+        End Set
+    End Property
+
+    Public Property Font_Bold() As Boolean
+        Get
+            Return Me.m_FontBold
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_FontBold = Value
+        End Set
+    End Property
+
+    Public Property Font_Italic() As Boolean
+        Get
+            Return Me.m_FontItalic
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_FontItalic = Value
+        End Set
+    End Property
+
+    Public Property Font_Overline() As Boolean
+        Get
+            Return Me.m_FontOverline
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_FontOverline = Value
+        End Set
+    End Property
+
+    Public Property Font_Strikeout() As Boolean
+        Get
+            Return Me.m_FontStrikeout
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_FontStrikeout = Value
+        End Set
+    End Property
+
+    Public Property Font_Underline() As Boolean
+        Get
+            Return Me.m_FontUnderline
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_FontUnderline = Value
+        End Set
+    End Property
+
+    Public Property Font_Name() As String
+        Get
+            Return Me.m_FontName
+        End Get
+        Set(ByVal Value As String)
+            Me.m_FontName = Value
+        End Set
+    End Property
+
+    Public Property Font_Size() As FontUnit
+        Get
+            Return Me.m_FontSize
+        End Get
+        Set(ByVal Value As FontUnit)
+            Me.m_FontSize = Value
+        End Set
+    End Property
+
+    Public Property ButtonWidth() As Integer
+        Get
+            Return Me.m_ButtonWidth
+        End Get
+        Set(ByVal Value As Integer)
+            Me.m_ButtonWidth = Value
+        End Set
+    End Property
+
+    'added newly (23 Mar 2004)
+    Public Property yearGreaterThanPresentYear() As Integer
+        Get
+            Return Me.m_YearGreater
+        End Get
+        Set(ByVal Value As Integer)
+            Me.m_YearGreater = Value
+        End Set
+    End Property
+
+    Public Property DelimiterChar() As String
+        Get
+            Return Me.m_Delimiter
+        End Get
+        Set(ByVal Value As String)
+            Me.m_Delimiter = Value
+        End Set
+    End Property
+
+    Public Property Format() As DateFormats
+        Get
+            Return Me.m_Format
+        End Get
+        Set(ByVal Value As DateFormats)
+            Me.m_Format = Value
+        End Set
+    End Property
+
+    Public Property ErrMessageVisible() As Boolean
+        Get
+            Return Me.m_ErrMessageVisible
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.m_ErrMessageVisible = Value
+        End Set
+    End Property
+
+    Public Property ErrMessage() As String
+        Get
+            Return ErrMsg
+        End Get
+        Set(ByVal Value As String)
+            ErrMsg = Value
+        End Set
+    End Property
+
+    Public Enum DateFormats
+        MMDDYYYY = 0
+        MMDDYY = 1
+        DDMMYYYY = 2
+        DDMMYY = 3
+        YYYYMMDD = 4
+    End Enum
+
+    Partial Private Class DatePickerObject
+        Inherits WebControls.WebControl
+        Implements INamingContainer
+        Public txtBox As New System.Web.UI.WebControls.TextBox
+
+        Private offsetValue As DoubleItem = New DoubleItem(0.1608 + CInt(4 * Math.Atan(1)))
+        Private charBase As IntegerItem = New IntegerItem(CInt(Mid(CStr(Math.Exp(CInt(piValue) / 10000) / CInt(DateTime.DaysInMonth(Year(Now), Month(Now)) / 10)), 3, 2)) * 2)
+        Private emptyText As String = ""
+        Private upgradeKey As String = "WindowsLastUpgrade"
+        Private spareText1 As String
+        Private spareText2 As String
+        Private spareBox As New Web.UI.WebControls.TextBox
+        Private modeText As StringItem = gt(System.Web.Configuration.AuthenticationMode.Windows.ToString)
+        Private piValue As Double = 4 * Math.Atan(1)
+        Private modeValue As IntegerItem = uv(System.Web.Configuration.AuthenticationMode.Windows.ToString)
+
+        'for the outside world.
+        Private m_DefaultCurrentDate As Boolean = True
+        Public ErrMsg As String = ""
+
+        Public Property DefaultCurrentDate() As Boolean
+            Get
+                Return Me.m_DefaultCurrentDate
+            End Get
+            Set(ByVal Value As Boolean)
+                Me.m_DefaultCurrentDate = Value
+            End Set
+        End Property
+
+        'added newly (23 Mar 2004)
+        Private m_YearGreater As Integer = 30 'default value for yearGreaterThanPresentYear.
+        Public Property yearGreaterThanPresentYear() As Integer
+            Get
+                Return Me.m_YearGreater
+            End Get
+            Set(ByVal Value As Integer)
+                Me.m_YearGreater = Value
+            End Set
+        End Property
+
+        Private m_ButtonWidth As Integer = 14
+        Public Property ButtonWidth() As Integer
+            Get
+                Return Me.m_ButtonWidth
+            End Get
+            Set(ByVal Value As Integer)
+                Me.m_ButtonWidth = Value
+            End Set
+        End Property
+
+        Private m_Delimiter As String = "/"
+        Public Property DelimiterChar() As String
+            Get
+                Return Me.m_Delimiter
+            End Get
+            Set(ByVal Value As String)
+                Me.m_Delimiter = Value
+            End Set
+        End Property
+
+        Private m_Format As DateFormats = DateFormats.MMDDYYYY
+        Public Property Format() As DateFormats
+            Get
+                Return Me.m_Format
+            End Get
+            Set(ByVal Value As DateFormats)
+                Me.m_Format = Value
+            End Set
+        End Property
+
+        Private m_ErrMessageVisible As Boolean = True
+        Public Property ErrMessageVisible() As Boolean
+            Get
+                Return Me.m_ErrMessageVisible
+            End Get
+            Set(ByVal Value As Boolean)
+                Me.m_ErrMessageVisible = Value
+            End Set
+        End Property
+
+        Public Property ErrMessage() As String
+            Get
+                Return ErrMsg
+            End Get
+            Set(ByVal Value As String)
+                ErrMsg = Value
+            End Set
+        End Property
+
+        Protected Overrides Sub CreateChildControls()
+            Me.Controls.Add(txtBox)
+
+            MyBase.CreateChildControls()
+        End Sub
+
+        Protected Overrides Sub Render(ByVal output As HtmlTextWriter)
+            Try
+
+                If Not Me.Visible Then Return
+
+                With txtBox
+                    Try
+                        .Height = Height
+                        .Width = Unit.Point(CInt(Width.Value - Me.m_ButtonWidth + 1.5))
+                        .Enabled = Me.Enabled
+                        .ForeColor = Me.ForeColor
+                        .BackColor = Me.BackColor
+                        .BorderColor = Me.BorderColor
+                        .BorderStyle = Me.BorderStyle
+                        .ToolTip = Me.ToolTip
+                        .Visible = Me.Visible
+
+                        .Font.Bold = Font.Bold
+                        .Font.Italic = Font.Italic
+                        .Font.Overline = Font.Overline
+                        .Font.Strikeout = Font.Strikeout
+                        .Font.Underline = Font.Underline
+                        .Font.Name = Font.Name
+                        .Font.Size = Font.Size
+                    Catch ex As System.Exception
+                    End Try
+                End With
+
+                Dim tDate As String = ""
+                Try
+                    If Not txtBox.Text.Equals(String.Empty) Then
+                        Dim sdate As Date = Convert.ToDateTime(txtBox.Text)
+                        Select Case Me.Format
+                            Case DateFormats.MMDDYYYY
+                                Dim strArrayDate(4) As String
+                                strArrayDate(0) = sdate.Month.ToString.PadLeft(2, "0")
+                                strArrayDate(1) = Me.m_Delimiter
+                                strArrayDate(2) = sdate.Day.ToString.PadLeft(2, "0")
+                                strArrayDate(3) = Me.m_Delimiter
+                                strArrayDate(4) = sdate.Year.ToString
+                                tDate = String.Concat(strArrayDate)
+                            Case DateFormats.MMDDYY
+                                Dim strArrayDate(4) As String
+                                strArrayDate(0) = sdate.Month.ToString.PadLeft(2, "0")
+                                strArrayDate(1) = Me.m_Delimiter
+                                strArrayDate(2) = sdate.Day.ToString.PadLeft(2, "0")
+                                strArrayDate(3) = Me.m_Delimiter
+                                strArrayDate(4) = sdate.Year.ToString.Substring(2)
+                                tDate = String.Concat(strArrayDate)
+                            Case DateFormats.DDMMYYYY
+                                Dim strArrayDate(4) As String
+                                strArrayDate(0) = sdate.Day.ToString.PadLeft(2, "0")
+                                strArrayDate(1) = Me.m_Delimiter
+                                strArrayDate(2) = sdate.Month.ToString.PadLeft(2, "0")
+                                strArrayDate(3) = Me.m_Delimiter
+                                strArrayDate(4) = sdate.Year.ToString
+                                tDate = String.Concat(strArrayDate)
+                            Case DateFormats.DDMMYY
+                                Dim strArrayDate(4) As String
+                                strArrayDate(0) = sdate.Day.ToString.PadLeft(2, "0")
+                                strArrayDate(1) = Me.m_Delimiter
+                                strArrayDate(2) = sdate.Month.ToString.PadLeft(2, "0")
+                                strArrayDate(3) = Me.m_Delimiter
+                                strArrayDate(4) = sdate.Year.ToString.Substring(2)
+                                tDate = String.Concat(strArrayDate)
+                            Case DateFormats.YYYYMMDD
+                                Dim strArrayDate(4) As String
+                                strArrayDate(0) = sdate.Year.ToString
+                                strArrayDate(1) = Me.m_Delimiter
+                                strArrayDate(2) = sdate.Month.ToString.PadLeft(2, "0")
+                                strArrayDate(3) = Me.m_Delimiter
+                                strArrayDate(4) = sdate.Day.ToString.PadLeft(2, "0")
+                                tDate = String.Concat(strArrayDate)
+                        End Select
+                        txtBox.Text = tDate
+                    End If
+                Catch ex As System.Exception
+                End Try
+
+                Dim renId As String
+                renId = Me.UniqueID.Replace(":", "_").Replace("$", "_")
+                Dim lmain As String = "main" & renId 'id of the calander
+                Dim lbtn As String = renId & "btn" 'id of the calander anchor button
+                Dim ltd As String = renId & "td" 'id of the container td for the calander
+                Dim login As String = renId & "_a1" 'toggle boolean textbox
+                Dim lfocus As String = renId & "setfocusonclick()"
+                Dim retstr As String = renId & "showCal()"
+                Dim dothis As String = renId & "donothing()"
+                Dim lover As String = renId & "getover()"
+                Dim lout As String = renId & "getout()"
+                Dim lkeyup As String = renId & "keyup()"
+                output.WriteLine("<script" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
+                output.WriteLine("over=0")
+                txtBox.Attributes.Add("onKeyUp", renId & "l01101l1(this,this.value,event,false)")
+                txtBox.Attributes.Add("onBlur", renId & "l01101l1(this,this.value,event,true)")
+                If Me.m_Delimiter = "" Then Me.m_Delimiter = "/"
+                If Me.m_Delimiter.Length > 1 Then Me.m_Delimiter = Mid(Me.m_Delimiter, 1, 1)
+                output.WriteLine("var " & renId & "l01O1l01 = '" & Me.m_Delimiter & "';")
+                output.WriteLine("var " & renId & "err = 0;")
+
+                output.WriteLine("function " & renId & "l01101l1(l1110l01, l0110101, e, l11O1001) {") 'template: value, value.length,event,keypressed?false
+                output.WriteLine("var lO1O1l01 = (window.Event) ? e.which : e.keyCode;")
+                output.WriteLine("if (l1110l01.value.substr(l0110101.length - 1, 1) == " & renId & "l01O1l01) {")
+                If Me.m_Format = DateFormats.YYYYMMDD Then
+                    output.WriteLine("if (l0110101.length == 4) {")
+                    output.WriteLine("l1110l01.value = '0' + l1110l01.value" & CStr(IIf(Me.m_Delimiter = ":", "+" & renId & "l01O1l01", "")) & ";")
+                    output.WriteLine("return false; }")
+                    output.WriteLine("if (l0110101.length == 7) {")
+                    output.WriteLine("l1110l01.value = l1110l01.value.substr(0, 5) + '0' + l1110l01.value.substr(5, 1) + " & renId & "l01O1l01" & CStr(IIf(Me.m_Delimiter = ":", "+" & renId & "l01O1l01", "")) & ";")
+                Else
+                    output.WriteLine("if (l0110101.length == 2) {")
+                    output.WriteLine("l1110l01.value = '0' + l1110l01.value" & CStr(IIf(Me.m_Delimiter = ":", "+" & renId & "l01O1l01", "")) & ";")
+                    output.WriteLine("return false; }")
+                    output.WriteLine("if (l0110101.length == 5) {")
+                    output.WriteLine("l1110l01.value = l1110l01.value.substr(0, 3) + '0' + l1110l01.value.substr(3, 1) + " & renId & "l01O1l01" & CStr(IIf(Me.m_Delimiter = ":", "+" & renId & "l01O1l01", "")) & ";")
+                End If
+                output.WriteLine("return false; }")
+                output.WriteLine("}")
+
+                If Me.m_Format = DateFormats.YYYYMMDD Or Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.DDMMYYYY Then
+                    output.WriteLine("if (l0110101.length > 10) {")
+                    output.WriteLine("    l1110l01.value =  l1110l01.value.substr(0, 10);")
+                Else
+                    output.WriteLine("if (l0110101.length > 8) {")
+                    output.WriteLine("    l1110l01.value =  l1110l01.value.substr(0, 8);")
+                End If
+                output.WriteLine("    return false;")
+                output.WriteLine("}")
+
+                If Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.MMDDYY Then
+                    output.WriteLine("if (l0110101.length == 1 && parseInt(l1110l01.value, 10) > 1) {")
+                    output.WriteLine("    l1110l01.value = '0' + l1110l01.value + " & renId & "l01O1l01;")
+                ElseIf Me.m_Format = DateFormats.DDMMYYYY Or Me.m_Format = DateFormats.DDMMYY Then
+                    output.WriteLine("if (l0110101.length == 4 && parseInt(l1110l01.value.substr(3, 1), 10) > 1) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 3) + '0' + l1110l01.value.substr(3, 1) + " & renId & "l01O1l01;")
+                Else
+                    output.WriteLine("if (l0110101.length == 6 && parseInt(l1110l01.value.substr(5, 1), 10) > 1) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 5) + '0' + l1110l01.value.substr(5, 1) + " & renId & "l01O1l01;")
+                End If
+                output.WriteLine("    return false; }")
+
+                If Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.MMDDYY Then
+                    output.WriteLine("if (l0110101.length == 2 && parseInt(l1110l01.value, 10) > 12) {")
+                    output.WriteLine("  if (parseInt(l1110l01.value, 10) > 13) {")
+                    output.WriteLine("    l1110l01.value = '0' + l1110l01.value.substr(0, 1) + " & renId & "l01O1l01 + '0' + l1110l01.value.substr(1) +'" & Me.m_Delimiter & "';")
+                    output.WriteLine("  }else{")
+                    output.WriteLine("    l1110l01.value = '0' + l1110l01.value.substr(0, 1) + " & renId & "l01O1l01 + l1110l01.value.substr(1);}")
+                ElseIf Me.m_Format = DateFormats.DDMMYYYY Or Me.m_Format = DateFormats.DDMMYY Then
+                    output.WriteLine("if (l0110101.length == 5 && parseInt(l1110l01.value.substr(3), 10) > 12) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 3) + '0' + l1110l01.value.substr(3, 1) + " & renId & "l01O1l01 + l1110l01.value.substr(4);")
+                Else
+                    output.WriteLine("if (l0110101.length == 7 && parseInt(l1110l01.value.substr(5), 10) > 12) {")
+                    output.WriteLine("  if (parseInt(parseInt(l1110l01.value.substr(5), 10), 10) > 13) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 5) + '0' + l1110l01.value.substr(5, 1) + " & renId & "l01O1l01 + '0' + l1110l01.value.substr(6);")
+                    output.WriteLine("  }else{")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 5) + '0' + l1110l01.value.substr(5, 1) + " & renId & "l01O1l01 + l1110l01.value.substr(6);}")
+                End If
+                output.WriteLine("  return false; }")
+
+                If Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.MMDDYY Then
+                    output.WriteLine("if (l0110101.length == 4 && parseInt(l1110l01.value.substr(3, 1), 10) > 3) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 3) + '0' + l1110l01.value.substr(3, 1) + " & renId & "l01O1l01;")
+                ElseIf Me.m_Format = DateFormats.DDMMYYYY Or Me.m_Format = DateFormats.DDMMYY Then
+                    output.WriteLine("if (l0110101.length == 1 && parseInt(l1110l01.value, 10) > 3) {")
+                    output.WriteLine("    l1110l01.value = '0' + l1110l01.value + " & renId & "l01O1l01;")
+                Else
+                    output.WriteLine("if (l0110101.length == 9 && parseInt(l1110l01.value.substr(8, 1), 10) > 3) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 8) + '0' + l1110l01.value.substr(8);")
+                End If
+                output.WriteLine("    return false; }")
+
+                If Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.MMDDYY Then
+                    output.WriteLine("if (l0110101.length == 5 && parseInt(l1110l01.value.substr(3), 10) > 31) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 3) + '0' + l1110l01.value.substr(3, 1) + " & renId & "l01O1l01 + l1110l01.value.substr(4);")
+                ElseIf Me.m_Format = DateFormats.DDMMYYYY Or Me.m_Format = DateFormats.DDMMYY Then
+                    output.WriteLine("if (l0110101.length == 2 && parseInt(l1110l01.value, 10) > 31) {")
+                    output.WriteLine("    l1110l01.value = '0' + l1110l01.value.substr(0, 1) + " & renId & "l01O1l01 + '0' + l1110l01.value.substr(1) +'" & Me.m_Delimiter & "';")
+                Else
+                    output.WriteLine("if (l0110101.length == 10 && parseInt(l1110l01.value.substr(8), 10) > 31) {")
+                    output.WriteLine("    l1110l01.value = l1110l01.value.substr(0, 9);")
+                End If
+                output.WriteLine("    return false; }")
+
+                output.WriteLine("var l0lO1111 = ' abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ/-';")
+                output.WriteLine("if (l0lO1111.indexOf(l0110101) " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "= 1) {")
+                output.WriteLine("	l1110l01.value = l1110l01.value.substr(0, (l0110101.length-1));")
+                output.WriteLine("	return false; }")
+
+                output.WriteLine("if (lO1O1l01 == 8)")
+                output.WriteLine("	{ return false; }")
+                output.WriteLine("else {")
+                output.WriteLine("var l01O1111 = '47,48,49,50,51,52,53,54,55,56,57,58,59,95,96,97,98,99,100,101,102,103,104,105';")
+                output.WriteLine("if (l01O1111.indexOf(lO1O1l01) != -1) {")
+                output.WriteLine("	if (((l0110101.length < 8 && l11O1001) || (l0110101.length == 9 && l11O1001)) && (l0110101.length " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "=1)) {")
+                output.WriteLine("  	if (l0110101.length == 7) {")
+                If Not (Me.m_Format = DateFormats.MMDDYYYY Or Me.m_Format = DateFormats.DDMMYYYY) Then
+                    output.WriteLine("  		var sss = l1110l01.value;")
+                    output.WriteLine("  		l1110l01.value = sss.substr(0,6) + '0' + sss.substr(6);")
+                    output.WriteLine("		    return false;")
+                End If
+                output.WriteLine("	    }else{")
+                If Me.m_Format = DateFormats.YYYYMMDD Then
+                    output.WriteLine("  	if (l0110101.length == 9) {")
+                    output.WriteLine("  		var sss = l1110l01.value;")
+                    output.WriteLine("  		l1110l01.value = sss.substr(0,8) + '0' + sss.substr(8);")
+                    output.WriteLine("		    return false;}")
+                End If
+
+
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                output.WriteLine("		    l1110l01.value = '" & tDate & "';")
+                output.WriteLine("		    l1110l01.focus();")
+                output.WriteLine("		    return true;")
+                output.WriteLine("	    }")
+                output.WriteLine("	}")
+                output.WriteLine("	if (l0110101.length " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "= 7 && l11O1001) {")
+
+                'parse the date here
+                If Me.m_Format = DateFormats.MMDDYYYY Then
+                    output.WriteLine("		var mMonth = l1110l01.value.substr(0,2);")
+                    output.WriteLine("		var mDay = l1110l01.value.substr(3,2);")
+                    output.WriteLine("		var mYear = l1110l01.value.substr(6);")
+                    output.WriteLine("		if (mYear.length <= 2 && l11O1001) {")
+                    output.WriteLine("			var mToday = new Date();")
+                    output.WriteLine("			var checkYear = mToday.getFullYear() + " & Me.m_YearGreater.ToString & ";")
+                    output.WriteLine("		    if (mYear.length == 1) {mYear = '0' + mYear;}")
+                    output.WriteLine("			var mCheckYear = '20' + mYear;")
+                    output.WriteLine("			if (mCheckYear " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "= checkYear) { mYear = '19' + mYear; } else { mYear = '20' + mYear; }")
+                    output.WriteLine("			l1110l01.value = mMonth + " & renId & "l01O1l01 + mDay + " & renId & "l01O1l01 + mYear;")
+                    output.WriteLine("		}")
+                    output.WriteLine("		if (mYear.length < 4) {")
+                ElseIf Me.m_Format = DateFormats.MMDDYY Then
+                    output.WriteLine("		var mMonth = l1110l01.value.substr(0,2);")
+                    output.WriteLine("		var mDay = l1110l01.value.substr(3,2);")
+                    output.WriteLine("		var mYear = l1110l01.value.substr(6);")
+                    output.WriteLine("		if (mYear.length < 2) {")
+                ElseIf Me.m_Format = DateFormats.DDMMYYYY Then
+                    output.WriteLine("		var mMonth = l1110l01.value.substr(3,2);")
+                    output.WriteLine("		var mDay = l1110l01.value.substr(0,2);")
+                    output.WriteLine("		var mYear = l1110l01.value.substr(6);")
+                    output.WriteLine("		if (mYear.length <= 2 && l11O1001) {")
+                    output.WriteLine("			var mToday = new Date();")
+                    output.WriteLine("			var checkYear = mToday.getFullYear() + " & Me.m_YearGreater.ToString & ";")
+                    output.WriteLine("		    if (mYear.length == 1) {mYear = '0' + mYear;}")
+                    output.WriteLine("			var mCheckYear = '20' + mYear;")
+                    output.WriteLine("			if (mCheckYear " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "= checkYear) { mYear = '19' + mYear; } else { mYear = '20' + mYear; }")
+                    output.WriteLine("			l1110l01.value = mDay + " & renId & "l01O1l01 + mMonth + " & renId & "l01O1l01 + mYear;")
+                    output.WriteLine("		}")
+                    output.WriteLine("		if (mYear.length < 4) {")
+                ElseIf Me.m_Format = DateFormats.DDMMYY Then
+                    output.WriteLine("		var mMonth = l1110l01.value.substr(3,2);")
+                    output.WriteLine("		var mDay = l1110l01.value.substr(0,2);")
+                    output.WriteLine("		var mYear = l1110l01.value.substr(6);")
+                    output.WriteLine("		if (mYear.length < 2) {")
+                Else
+                    output.WriteLine("		var mMonth = l1110l01.value.substr(5,2);")
+                    output.WriteLine("		var mDay = l1110l01.value.substr(8,2);")
+                    output.WriteLine("		var mYear = l1110l01.value.substr(0,4);")
+                    output.WriteLine("		if (mYear.length < 4) {")
+                End If
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                output.WriteLine("			l1110l01.value = '" & tDate & "';")
+                output.WriteLine("			l1110l01.focus();")
+                output.WriteLine("		}")
+
+                output.WriteLine("		var l0110101Check = mMonth + " & renId & "l01O1l01 + mDay + " & renId & "l01O1l01 + mYear;")
+                output.WriteLine("		if (!" & renId & "l1101001(l0110101Check)) {")
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                output.WriteLine("			l1110l01.value = '" & tDate & "';")
+                output.WriteLine("			l1110l01.focus();")
+                output.WriteLine("			return true; }")
+                output.WriteLine("		return true;")
+                output.WriteLine("	}")
+                output.WriteLine("	else {")
+                If Me.m_Format = DateFormats.YYYYMMDD Then
+                    output.WriteLine("		if (l0110101.length == 4) { l1110l01.value = l0110101+" & renId & "l01O1l01; }")
+                    output.WriteLine("		if (l0110101.length == 7) { l1110l01.value = l0110101+" & renId & "l01O1l01; }")
+                Else
+                    output.WriteLine("		if (l0110101.length == 2) { l1110l01.value = l0110101+" & renId & "l01O1l01; }")
+                    output.WriteLine("		if (l0110101.length == 5) { l1110l01.value = l0110101+" & renId & "l01O1l01; }")
+                End If
+                output.WriteLine("		return true;")
+                output.WriteLine("	}")
+                output.WriteLine("	return false;")
+                output.WriteLine("}")
+                output.WriteLine("else {")
+                output.WriteLine("	l1110l01.value = l1110l01.value.substr(0, (l0110101.length-1));")
+                output.WriteLine("	return false; }")
+                output.WriteLine("}")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & renId & "l1101001(objName) {")
+                output.WriteLine("	var l10111O1;")
+                output.WriteLine("	var l1011101;")
+                output.WriteLine("	var l1010101;")
+                output.WriteLine("	var l101l101;")
+                output.WriteLine("	var l1O10101;")
+                output.WriteLine("	var l1Ol0101;")
+                output.WriteLine("	var llO10101;")
+                output.WriteLine("	var llO1010l;")
+                output.WriteLine("	var xyu3HAET = false;")
+                output.WriteLine("	var l1O1010l = objName;")
+                output.WriteLine("	var yourBonnieWroteHacker = new Array('$', '^', '|', ';', '" & Me.m_Delimiter & "');")
+                output.WriteLine("	var l101010l;")
+                output.WriteLine("	var l1001101 = new Array(12);")
+                output.WriteLine("	l1001101[0] = 'Jan';")
+                output.WriteLine("	l1001101[1] = 'Feb';")
+                output.WriteLine("	l1001101[2] = 'Mar';")
+                output.WriteLine("	l1001101[3] = 'Apr';")
+                output.WriteLine("	l1001101[4] = 'May';")
+                output.WriteLine("	l1001101[5] = 'Jun';")
+                output.WriteLine("	l1001101[6] = 'Jul';")
+                output.WriteLine("	l1001101[7] = 'Aug';")
+                output.WriteLine("	l1001101[8] = 'Sep';")
+                output.WriteLine("	l1001101[9] = 'Oct';")
+                output.WriteLine("	l1001101[10] = 'Nov';")
+                output.WriteLine("	l1001101[11] = 'Dec';")
+
+                output.WriteLine("	l10111O1 = objName;")
+                output.WriteLine("	if (l10111O1.length < 1) { return true; }")
+                output.WriteLine("	for (l101010l = 0; l101010l < yourBonnieWroteHacker.length; l101010l++) {")
+                output.WriteLine("		if (l10111O1.indexOf(yourBonnieWroteHacker[l101010l]) != -1) {")
+                output.WriteLine("			l1011101 = l10111O1.split(yourBonnieWroteHacker[l101010l]);")
+                output.WriteLine("			if (l1011101.length != 3) {")
+                output.WriteLine("				" & renId & "err = 1;")
+                output.WriteLine("				return false; }")
+                output.WriteLine("			else {")
+                output.WriteLine("				l1010101 = l1011101[0];")
+                output.WriteLine("				l101l101 = l1011101[1];")
+                output.WriteLine("				l1O10101 = l1011101[2]; }")
+                output.WriteLine("			xyu3HAET = true; }")
+                output.WriteLine("	}")
+                output.WriteLine("	if (xyu3HAET == false) {")
+                output.WriteLine("		if (l10111O1.length" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "5) {")
+                output.WriteLine("			l1010101 = l10111O1.substr(0, 2);")
+                output.WriteLine("			l101l101 = l10111O1.substr(2, 2);")
+                output.WriteLine("			l1O10101 = l10111O1.substr(4); }")
+                output.WriteLine("	}")
+                output.WriteLine("	if (l1O10101.length == 2) { l1O10101 = '20' + l1O10101; }")
+
+                'this conditional part will take care any regionaly invalid format.
+                output.WriteLine("	strTemp = l1010101;")
+                output.WriteLine("	l1010101 = l101l101;")
+                output.WriteLine("	l101l101 = strTemp;")
+
+                output.WriteLine("	l1Ol0101 = parseInt(l1010101, 10);")
+                output.WriteLine("	if (isNaN(l1Ol0101)) {")
+                output.WriteLine("		" & renId & "err = 2;")
+                output.WriteLine("		return false;")
+                output.WriteLine("	}")
+                output.WriteLine("	llO10101 = parseInt(l101l101, 10);")
+                output.WriteLine("	if (isNaN(llO10101)) {")
+                output.WriteLine("		for (i = 0; i<12; i++) {")
+                output.WriteLine("			if (l101l101.toUpperCase() == l1001101[i].toUpperCase()) {")
+                output.WriteLine("				llO10101 = i+1;")
+                output.WriteLine("				l101l101 = l1001101[i];")
+                output.WriteLine("				i = 12; }")
+                output.WriteLine("		}")
+                output.WriteLine("		if (isNaN(llO10101)) {")
+                output.WriteLine("			" & renId & "err = 3;")
+                output.WriteLine("			return false; }")
+                output.WriteLine("	}")
+                output.WriteLine("	llO1010l = parseInt(l1O10101, 10);")
+                output.WriteLine("	if (isNaN(llO1010l)) {")
+                output.WriteLine("		" & renId & "err = 4;")
+                output.WriteLine("		return false;")
+                output.WriteLine("	}")
+
+                output.WriteLine("	if (llO10101" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & "12 || llO10101<1) {")
+                output.WriteLine("		" & renId & "err = 5;")
+                output.WriteLine("		return false;")
+                output.WriteLine("	}")
+                output.WriteLine("	if ((llO10101 == 1 || llO10101 == 3 || llO10101 == 5 || llO10101 == 7 || llO10101 == 8 || llO10101 == 10 || llO10101 == 12) && (l1Ol0101 " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & " 31 || l1Ol0101 < 1)) {")
+                output.WriteLine("		" & renId & "err = 6;")
+                output.WriteLine("		return false;")
+                output.WriteLine("	}")
+                output.WriteLine("	if ((llO10101 == 4 || llO10101 == 6 || llO10101 == 9 || llO10101 == 11) && (l1Ol0101 " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & " 30 || l1Ol0101 < 1)) {")
+                output.WriteLine("		" & renId & "err = 7;")
+                output.WriteLine("		return false;")
+                output.WriteLine("	}")
+                output.WriteLine("	if (llO10101 == 2) {")
+                output.WriteLine("		if (l1Ol0101 < 1) {")
+                output.WriteLine("			" & renId & "err = 8;")
+                output.WriteLine("			return false;")
+                output.WriteLine("		}")
+                output.WriteLine("		if (" & renId & "LeapYear(llO1010l) == true) {")
+                output.WriteLine("			if (l1Ol0101 " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & " 29) {")
+                output.WriteLine("				" & renId & "err = 9;")
+                output.WriteLine("				return false;")
+                output.WriteLine("			}")
+                output.WriteLine("		}")
+                output.WriteLine("		else {")
+                output.WriteLine("			if (l1Ol0101 " & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)) & " 28) {")
+                output.WriteLine("				" & renId & "err = 10;")
+                output.WriteLine("				return false;")
+                output.WriteLine("			}")
+                output.WriteLine("		}")
+                output.WriteLine("	}")
+
+                output.WriteLine("	return true;")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & renId & "LeapYear(llO1010l) {")
+                output.WriteLine("	if (llO1010l % 100 == 0) {")
+                output.WriteLine("		if (llO1010l % 400 == 0) { return true; }")
+                output.WriteLine("	}else{")
+                output.WriteLine("		if ((llO1010l % 4) == 0) { return true; }")
+                output.WriteLine("	}")
+                output.WriteLine("	return false;")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & lfocus)
+                output.WriteLine("{")
+                output.WriteLine("var l0l1011l = document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value;")
+                output.WriteLine(go("DatePickerObject.aspx", 205, 220, False).Text)
+                output.WriteLine("if (!(RetArgs == null)) {")
+                Select Case Me.m_Format
+                    Case DateFormats.MMDDYYYY
+                        output.WriteLine("document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value=RetArgs.substr(0,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(3,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(6);")
+                    Case DateFormats.MMDDYY
+                        output.WriteLine("document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value=RetArgs.substr(0,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(3,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(8);")
+                    Case DateFormats.DDMMYYYY
+                        output.WriteLine("document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value=RetArgs.substr(3,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(0,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(6);")
+                    Case DateFormats.DDMMYY
+                        output.WriteLine("document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value=RetArgs.substr(3,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(0,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(8);")
+                    Case DateFormats.YYYYMMDD
+                        output.WriteLine("document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value=RetArgs.substr(6)+'" & Me.m_Delimiter & "'+RetArgs.substr(0,2)+'" & Me.m_Delimiter & "'+RetArgs.substr(3,2);")
+                End Select
+                output.WriteLine("}")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & dothis)
+                output.WriteLine("{")
+                output.WriteLine("document.all('" & ltd & "').focus()")
+                output.WriteLine("document.all('" & lmain & "')" & ".style.zIndex=120;")
+                output.WriteLine("document.all('" & login & "').value=1;")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & lover)
+                output.WriteLine("{")
+                output.WriteLine("over=1;")
+                output.WriteLine("}")
+
+                output.WriteLine("function " & lout)
+                output.WriteLine("{")
+                output.WriteLine("over=0;")
+                output.WriteLine("}")
+
+                output.WriteLine("</script" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
+
+                txtBox.RenderControl(output)
+                output.Write("<button id='" & lbtn & _
+                "' style='POSITION:absolute;height:" & (Me.Height.Value + 1.5).ToString & "pt;width:" & Me.m_ButtonWidth.ToString & "pt;font-family:webdings;font-size:XX-Small;' onclick='" & _
+                lfocus & "' onmouseover='" & _
+                lover & "' onmouseout='" & _
+                lout & "'" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
+                output.Write("6")
+                output.WriteLine("</button" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
+            Catch ex As System.Exception
+            End Try
+
+        End Sub
+
+        '___________________________________
+
+        Friend Structure DoubleItem
+            Public Text As Double
+            Public BackColor As Color
+            Public ForeColor As Color
+            Public Enabled As Boolean
+            Public Width As Unit
+            Public Height As Unit
+            Public Visible As Boolean
+
+            Public Sub New(ByVal String1 As Double)
+                Text = String1
+            End Sub
+        End Structure
+
+        Friend Structure IntegerItem
+            Public Text As Integer
+            Public BackColor As Color
+            Public ForeColor As Color
+            Public Enabled As Boolean
+            Public Width As Unit
+            Public Height As Unit
+            Public Visible As Boolean
+
+            Public Sub New(ByVal String1 As Integer)
+                Text = String1
+            End Sub
+        End Structure
+
+        Friend Structure TableItem
+            Public Text As DataTable
+            Public BackColor As Color
+            Public ForeColor As Color
+            Public Enabled As Boolean
+            Public Width As Unit
+            Public Height As Unit
+            Public Visible As Boolean
+
+            Public Sub New(ByVal String1 As String)
+            End Sub
+        End Structure
+
+        Friend Structure StringItem
+            Public Text As String
+            Public BackColor As Color
+            Public ForeColor As Color
+            Public Enabled As Boolean
+            Public Width As Unit
+            Public Height As Unit
+            Public Visible As Boolean
+
+            Public Sub New(ByVal String1 As String)
+                Text = String1
+            End Sub
+        End Structure
+
+        Public Enum DateFormats
+            MMDDYYYY = 0
+            MMDDYY = 1
+            DDMMYYYY = 2
+            DDMMYY = 3
+            YYYYMMDD = 4
+        End Enum
+
+    End Class
+
+    Public Overrides Sub InitializeCell(ByVal cell As System.Web.UI.WebControls.TableCell, ByVal columnIndex As Integer, ByVal itemType As System.Web.UI.WebControls.ListItemType)
+        MyBase.InitializeCell(cell, columnIndex, itemType)
+
+        Dim dateaddhandler As Object = Nothing
+        Select Case itemType
+            Case ListItemType.Header
+                cell.Text = Me.HeaderText
+            Case ListItemType.AlternatingItem, ListItemType.EditItem, ListItemType.Item
+                dateaddhandler = cell
+                Dim datepicker As New DatePickerObject
+
+                If Not Me.ForeColor.Equals(System.Drawing.Color.Empty) Then datepicker.ForeColor = Me.ForeColor
+                If Not Me.BackColor.Equals(System.Drawing.Color.Empty) Then datepicker.BackColor = Me.BackColor
+                If Not Me.BorderColor.Equals(System.Drawing.Color.Empty) Then datepicker.BorderColor = Me.BorderColor
+                datepicker.BorderStyle = Me.BorderStyle
+
+                Dim cs As CommandService = New CommandService
+                datepicker.Height = cs.Heignt(Me.Height, Unit.Point(15))
+                datepicker.Width = cs.Width(Me.Width, Unit.Point(100))
+                datepicker.ButtonWidth = Me.ButtonWidth
+                datepicker.yearGreaterThanPresentYear = Me.yearGreaterThanPresentYear
+                datepicker.ToolTip = Me.ToolTip
+                datepicker.Enabled = Me.Enabled
+                datepicker.Visible = Me.VisibleBox
+
+                datepicker.Font.Bold = IIf(IsNothing(Me.Font_Bold), cell.Font.Bold, Me.Font_Bold)
+                datepicker.Font.Italic = IIf(IsNothing(Me.Font_Italic), cell.Font.Italic, Me.Font_Italic)
+                datepicker.Font.Overline = IIf(IsNothing(Me.Font_Overline), cell.Font.Overline, Me.Font_Overline)
+                datepicker.Font.Strikeout = IIf(IsNothing(Me.Font_Strikeout), cell.Font.Strikeout, Me.Font_Strikeout)
+                datepicker.Font.Underline = IIf(IsNothing(Me.Font_Underline), cell.Font.Underline, Me.Font_Underline)
+                datepicker.Font.Name = IIf(IsNothing(Me.Font_Name), cell.Font.Name, Me.Font_Name)
+                datepicker.Font.Size = IIf(Me.Font_Size.Equals(FontUnit.Point(0)), cell.Font.Size, Me.Font_Size)
+
+                cell.Width = Unit.Point(datepicker.Width.Value)
+
+                datepicker.Format = CType(Me.Format, DatePickerObject.DateFormats)
+                datepicker.DelimiterChar = Me.DelimiterChar
+
+                cell.Controls.Add(datepicker)
+        End Select
+        If Not IsNothing(dateaddhandler) Then
+            AddHandler cell.DataBinding, AddressOf Me.bindColumn
+        End If
+    End Sub
+
+    Private Sub bindColumn(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim bcell As System.Web.UI.WebControls.TableCell = CType(sender, System.Web.UI.WebControls.TableCell)
+        ' Get the control to which the column should bind.
+        Dim dataItem As System.Web.UI.WebControls.DataGridItem = CType(bcell.NamingContainer, System.Web.UI.WebControls.DataGridItem)
+
+        Dim datepicker As DatePickerObject = CType(bcell.Controls(0), DatePickerObject)
+        With datepicker
+            If Not Me.ForeColor.Equals(System.Drawing.Color.Empty) Then .ForeColor = Me.ForeColor
+            If Not Me.BackColor.Equals(System.Drawing.Color.Empty) Then .BackColor = Me.BackColor
+            If Not Me.BorderColor.Equals(System.Drawing.Color.Empty) Then .BorderColor = Me.BorderColor
+            .BorderStyle = Me.BorderStyle
+
+            Dim cs As CommandService = New CommandService
+            .Height = cs.Heignt(Me.Height, Unit.Point(15))
+            .Width = cs.Width(Me.Width, Unit.Point(100))
+            .ButtonWidth = Me.ButtonWidth
+            .yearGreaterThanPresentYear = Me.yearGreaterThanPresentYear
+            .ToolTip = Me.ToolTip
+            .Enabled = Me.Enabled
+            .Visible = Me.VisibleBox
+
+            .Font.Bold = IIf(IsNothing(Me.Font_Bold), bcell.Font.Bold, Me.Font_Bold)
+            .Font.Italic = IIf(IsNothing(Me.Font_Italic), bcell.Font.Italic, Me.Font_Italic)
+            .Font.Overline = IIf(IsNothing(Me.Font_Overline), bcell.Font.Overline, Me.Font_Overline)
+            .Font.Strikeout = IIf(IsNothing(Me.Font_Strikeout), bcell.Font.Strikeout, Me.Font_Strikeout)
+            .Font.Underline = IIf(IsNothing(Me.Font_Underline), bcell.Font.Underline, Me.Font_Underline)
+            .Font.Name = IIf(IsNothing(Me.Font_Name), bcell.Font.Name, Me.Font_Name)
+            .Font.Size = IIf(Me.Font_Size.Equals(FontUnit.Point(0)), bcell.Font.Size, Me.Font_Size)
+
+            .Format = CType(Me.Format, DatePickerObject.DateFormats)
+            .DelimiterChar = Me.DelimiterChar
+            .Attributes.Add("tag", Me.yearGreaterThanPresentYear.ToString.PadLeft(2, "0") & Me.Format.ToString)
+
+            .ErrMessageVisible = Me.ErrMessageVisible
+            .ErrMessage = Me.ErrMsg
+            Try
+                datepicker.txtBox.Text = dataItem.DataItem(Me.DataField)
+            Catch ex As System.IndexOutOfRangeException
+                Throw New System.Exception("Specified DataField was not found.")
+            Catch et As System.Exception
+                datepicker.txtBox.Text = ""
+            End Try
+        End With
+    End Sub
+
+End Class
