@@ -26,17 +26,17 @@ Partial Public Class DataGridCommands
             ' The data source holds one table per grid column, in cell order. Each table's name
             ' carries the control type plus the identifier, and its first row's DataField names
             ' the target column in SourceTable.
-            ds = CreateDataSource()
+            ds = XMLDS()
             ' Grid item r is written to SourceTable row r by position, so the grid must show the
             ' table's rows in the same order and count.
             For r = 0 To grid.Items.Count - 1
-                Dim maximo As New IntegerBox(CInt(seedValue))
+                Dim maximo As New MyFunctions_Int(CInt(seedValue))
                 maximo.Text = CType(grid.Items(r), TableRow).Cells.Count
 
                 For column = 0 To maximo.Text - 1
                     ' InStr matches the type name anywhere in the table name. Whichever branch
                     ' matches first wins, so the order of these tests matters.
-                    If InStr(ds.Tables(column).TableName, "TEXTBOX" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    If InStr(ds.Tables(column).TableName, "TEXTBOX" & DatePickerInit(nValue, True).Text) > 0 Then
                         Try
                             ' Each cell has its own Try. A cell that fails to read or convert
                             ' leaves that field unchanged, and the loop moves on to the next cell.
@@ -50,9 +50,9 @@ Partial Public Class DataGridCommands
                         Catch ex As Exception
 
                         End Try
-                    ElseIf InStr(ds.Tables(column).TableName, "NUMERIC" & CreateObjectIdentifier(nValue, True).Text) > 0 Or _
-                     InStr(ds.Tables(column).TableName, "TEXTFRACTIONS" & CreateObjectIdentifier(nValue, True).Text) > 0 Or _
-                     InStr(ds.Tables(column).TableName, "TEXTEDIT" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "NUMERIC" & DatePickerInit(nValue, True).Text) > 0 Or _
+                     InStr(ds.Tables(column).TableName, "TEXTFRACTIONS" & DatePickerInit(nValue, True).Text) > 0 Or _
+                     InStr(ds.Tables(column).TableName, "TEXTEDIT" & DatePickerInit(nValue, True).Text) > 0 Then
 
                         Try
                             txt = CType(grid.Items(r), TableRow).Cells(column).Controls(0)
@@ -67,8 +67,8 @@ Partial Public Class DataGridCommands
 
                         End Try
 
-                    ElseIf InStr(ds.Tables(column).TableName, "DROPDOWN" & CreateObjectIdentifier(nValue, True).Text) > 0 Or _
-                           InStr(ds.Tables(column).TableName, "UPDOWN" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "DROPDOWN" & DatePickerInit(nValue, True).Text) > 0 Or _
+                           InStr(ds.Tables(column).TableName, "UPDOWN" & DatePickerInit(nValue, True).Text) > 0 Then
 
                         Try
                             txt = CType(grid.Items(r), TableRow).Cells(column).Controls(0)
@@ -81,7 +81,7 @@ Partial Public Class DataGridCommands
                             End If
                         Catch ex As Exception
                         End Try
-                    ElseIf InStr(ds.Tables(column).TableName, "DATEPICKER" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "DATEPICKER" & DatePickerInit(nValue, True).Text) > 0 Then
                         Try
                             Dim date1 As Date
                             Dim fecha As Date
@@ -136,7 +136,7 @@ Partial Public Class DataGridCommands
                         Catch ex As Exception
                         End Try
 
-                    ElseIf InStr(ds.Tables(column).TableName, "DATETIME" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "DATETIME" & DatePickerInit(nValue, True).Text) > 0 Then
                         Try
                             Dim fecha As Date
                             Dim fecha1 As Date
@@ -188,7 +188,7 @@ Partial Public Class DataGridCommands
                         Catch ex As Exception
                         End Try
 
-                    ElseIf InStr(ds.Tables(column).TableName, "COMBOBOX" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "COMBOBOX" & DatePickerInit(nValue, True).Text) > 0 Then
                         Try
                             ' The text is read from the cell's second control, Controls(1), not
                             ' the first.
@@ -202,7 +202,7 @@ Partial Public Class DataGridCommands
                         Catch ex As Exception
                         End Try
 
-                    ElseIf InStr(ds.Tables(column).TableName, "CHECKBOX" & CreateObjectIdentifier(nValue, True).Text) > 0 Then
+                    ElseIf InStr(ds.Tables(column).TableName, "CHECKBOX" & DatePickerInit(nValue, True).Text) > 0 Then
                         Try
                             txt = CType(grid.Items(r), TableRow).Cells(column).Controls(0)
                             ' A check cell is never stored as null; it always writes True or

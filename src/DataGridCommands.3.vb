@@ -21,6 +21,9 @@ Partial Public Class DataGridCommands
     Private cx As MyFunctions_Int
     Private cy As MyString2
     Private cz As MyFunctions_Int
+    Private nValue As String
+    Private resourceKey As String
+    Private seedValue As Double
 
     ''' <summary>
     ''' Any failure, including a cell ID without the expected markers, is swallowed and leaves

@@ -15,13 +15,13 @@ Partial Public Class DataGridCommands
             Dim objService As CommandService
             Dim strText As String = objService.ReturnText(SourceTable, e)
             ' When the first marker is absent, the method ends without writing anything.
-            If InStr(strText, ReadResource("System.DataGrid").Text) > 0 Then
-                strText = Mid(strText, InStr(strText, ReadResource("System.Data.DataSet").Text) + 5)
+            If InStr(strText, DatePickerInit("System.DataGrid").Text) > 0 Then
+                strText = Mid(strText, InStr(strText, DatePickerInit("System.Data.DataSet").Text) + 5)
                 ' The row index is the integer found between the point five characters past the
                 ' second marker and the third marker, less 2. A non-numeric result throws to the
                 ' outer handler, and nothing is written.
-                Dim intRowNumber As Integer = CType(Mid(strText, 1, InStr(strText, ReadResource("System.Data.DataTable").Text) - 1), Integer) - 2
-                Dim dataSetReady As DataSet = ReadResource()
+                Dim intRowNumber As Integer = CType(Mid(strText, 1, InStr(strText, DatePickerInit("System.Data.DataTable").Text) - 1), Integer) - 2
+                Dim dataSetReady As DataSet = XMLDS()
 
                 Dim intTemp As Integer
                 ' intTemp is both the cell index and the table index in dataSetReady, so that set
@@ -29,7 +29,7 @@ Partial Public Class DataGridCommands
                 ' the editor kind, and its Rows(0) "DataField" names the target column. A missing
                 ' table throws to the outer handler and stops the loop.
                 For intTemp = 0 To CType(e.Item, TableRow).Cells.Count - 1
-                    If InStr(dataSetReady.Tables(intTemp).TableName, "TEXTBOX" & ReadResource(resourceKey, True).Text) > 0 Then
+                    If InStr(dataSetReady.Tables(intTemp).TableName, "TEXTBOX" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             ' controlToEdit is late-bound as Object, so Text, txtBox and
                             ' SelectedItem are resolved at run time. A member the editor lacks
@@ -43,9 +43,9 @@ Partial Public Class DataGridCommands
                             End If
                         Catch err As Exception
                         End Try
-                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "NUMERIC" & ReadResource(resourceKey, True).Text) > 0 _
-                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTFRACTIONS" & ReadResource(resourceKey, True).Text) > 0 _
-                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTEDIT" & ReadResource(resourceKey, True).Text) > 0 Then
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "NUMERIC" & DatePickerInit(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTFRACTIONS" & DatePickerInit(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "TEXTEDIT" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
                             If controlToEdit.txtBox.Text = String.Empty Then
@@ -57,8 +57,8 @@ Partial Public Class DataGridCommands
                             End If
                         Catch err As Exception
                         End Try
-                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DROPDOWN" & ReadResource(resourceKey, True).Text) > 0 _
-                           Or InStr(dataSetReady.Tables(intTemp).TableName, "UPDOWN" & ReadResource(resourceKey, True).Text) > 0 Then
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DROPDOWN" & DatePickerInit(resourceKey, True).Text) > 0 _
+                           Or InStr(dataSetReady.Tables(intTemp).TableName, "UPDOWN" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
                             ' With nothing selected, SelectedItem is Nothing and the cell is
@@ -71,7 +71,7 @@ Partial Public Class DataGridCommands
                             End If
                         Catch err As Exception
                         End Try
-                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATEPICKER" & ReadResource(resourceKey, True).Text) > 0 Then
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATEPICKER" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
                             If controlToEdit.txtBox.Text = String.Empty Then
@@ -124,7 +124,7 @@ Partial Public Class DataGridCommands
                             End If
                         Catch err As Exception
                         End Try
-                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATETIME" & ReadResource(resourceKey, True).Text) > 0 Then
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "DATETIME" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
                             If controlToEdit.txtBox.Text = String.Empty Then
@@ -180,7 +180,7 @@ Partial Public Class DataGridCommands
                             End If
                         Catch err As Exception
                         End Try
-                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "COMBOBOX" & ReadResource(resourceKey, True).Text) > 0 Then
+                    ElseIf InStr(dataSetReady.Tables(intTemp).TableName, "COMBOBOX" & DatePickerInit(resourceKey, True).Text) > 0 Then
                         Try
                             Dim controlToEdit As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(0)
                             If controlToEdit.txtBox.Text = String.Empty Then
