@@ -12,7 +12,7 @@ Partial Public Class DataGridCommands
     Public Sub UpdateRow(ByVal SourceTable As DataTable, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
         'puts into it values from editing fields
         Try
-            Dim objService As CommandService
+            Dim objService As New CommandService
             Dim strText As String = objService.ReturnText(SourceTable, e)
             ' When the first marker is absent, the method ends without writing anything.
             If InStr(strText, DatePickerInit("System.DataGrid").Text) > 0 Then
