@@ -734,7 +734,7 @@ Public Class DateTimeColumn
                             output.WriteLine("  		return true;")
                             output.WriteLine("	    }")
 
-                            If berrMessageVisible Then
+                            If bberrMessageVisible Then
                                 output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
                             End If
                             output.WriteLine("		l0010111.value = '" & strDateConcate & "';")
@@ -747,7 +747,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		var mSecond = l0010111.value.substr(6,2);")
                             output.WriteLine("		var l0010101Check = mHour + " & strUniqID & "l01O1l01 + mMinute + " & strUniqID & "l01O1l01 + mSecond;")
                             output.WriteLine("		if (!" & strUniqID & "l1101101(l0010101Check)) {")
-                            If berrMessageVisible Then
+                            If bberrMessageVisible Then
                                 output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
                             End If
                             output.WriteLine("			l0010111.value = '" & strDateConcate & "';")
@@ -769,7 +769,7 @@ Public Class DateTimeColumn
                             output.WriteLine("  		return true;")
                             output.WriteLine("	    }")
 
-                            If berrMessageVisible Then
+                            If bberrMessageVisible Then
                                 output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
                             End If
                             output.WriteLine("		l0010111.value = '" & strDateConcate & "';")
@@ -781,7 +781,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		var mMinute = l0010111.value.substr(3,2);")
                             output.WriteLine("		var l0010101Check = mHour + " & strUniqID & "l01O1l01 + mMinute;")
                             output.WriteLine("		if (!" & strUniqID & "l1101101(l0010101Check)) {")
-                            If berrMessageVisible Then
+                            If bberrMessageVisible Then
                                 output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
                             End If
                             output.WriteLine("		    l0010111.value = '" & strDateConcate & "';")
@@ -796,7 +796,7 @@ Public Class DateTimeColumn
                             output.WriteLine("	if (l0010101.length > 5 && l110l001) {")
                         End If
 
-                        If berrMessageVisible Then
+                        If bberrMessageVisible Then
                             output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
                         End If
                         output.WriteLine("		    l0010111.value = '" & strDateConcate & "';")
@@ -1019,7 +1019,7 @@ Public Class DateTimeColumn
                             output.WriteLine("  		l1110l01.value = sss.substr(0,8) + '0' + sss.substr(8);")
                             output.WriteLine("		    return false;}")
                         End If
-                        If berrMessageVisible Then
+                        If bberrMessageVisible Then
                             output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
                         End If
                         output.WriteLine("		    l1110l01.value = '" & strDateConcate & "';")
@@ -1070,7 +1070,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		var mYear = l1110l01.value.substr(0,4);")
                             output.WriteLine("		if (mYear.length < 4) {")
                         End If
-                        If berrMessageVisible Then
+                        If bberrMessageVisible Then
                             output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
                         End If
                         output.WriteLine("			l1110l01.value = '" & strDateConcate & "';")
@@ -1078,7 +1078,7 @@ Public Class DateTimeColumn
                         output.WriteLine("		}")
                         output.WriteLine("		var l0110101Check = mMonth + " & strUniqID + "l01O1l01 + mDay + " & strUniqID & "l01O1l01 + mYear;")
                         output.WriteLine("		if (!" & strUniqID & "l1101001(l0110101Check)) {")
-                        If berrMessageVisible Then
+                        If bberrMessageVisible Then
                             output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
                         End If
                         output.WriteLine("			l1110l01.value = '" & strDateConcate & "';")
