@@ -1,0 +1,89 @@
+Imports System.Web.UI.WebControls
+Imports DrareRen
+Imports Xunit
+
+Public Class CheckBoxColumnTests
+
+    <Fact>
+    Public Sub TicksTrueRowsOnly()
+        Dim html As String = Render(New CheckBoxColumn With {.DataField = "Value"}, Table(True, False, DBNull.Value))
+        Dim boxes = Text.RegularExpressions.Regex.Matches(html, "<input [^>]*type=""checkbox""[^>]*>")
+        Assert.Equal(3, boxes.Count)
+        Assert.Contains("checked", boxes(0).Value)
+        Assert.DoesNotContain("checked", boxes(1).Value)
+        Assert.DoesNotContain("checked", boxes(2).Value)
+    End Sub
+
+End Class
+
+Public Class UpDownColumnTests
+
+    <Fact>
+    Public Sub ListsTableRowsAndSelectsTheRowsValue()
+        Dim choices As New DataTable
+        choices.Columns.Add("Id")
+        choices.Columns.Add("Name")
+        choices.Rows.Add("1", "One")
+        choices.Rows.Add("2", "Two")
+        Dim column As New UpDownColumn With {.DataField = "Value", .DisplayMember = "Name", .ValueMember = "Id"}
+        column.DataSource = choices
+
+        Dim html As String = Render(column, Table("2", "1"))
+
+        Assert.Equal(2, CountOf(html, "<option value=""""></option>"))
+        Assert.Contains(">One</option>", html)
+        Assert.Equal({"2", "1"}, Selected(html))
+    End Sub
+
+    <Fact>
+    Public Sub TakesStringArraysAndDataViews()
+        Dim fromArray As New UpDownColumn With {.DataField = "Value"}
+        fromArray.DataSource = New String() {"Red", "Green"}
+        Dim html As String = Render(fromArray, Table("Green", "Red"))
+        Assert.DoesNotContain("<option value=""""></option>", html)
+        Assert.Equal({"Green", "Red"}, Selected(html))
+
+        Dim choices As New DataTable
+        choices.Columns.Add("Id")
+        choices.Columns.Add("Name")
+        choices.Rows.Add("1", "One")
+        choices.Rows.Add("2", "Two")
+        Dim fromView As New UpDownColumn With {.DataField = "Value", .DisplayMember = "Name", .ValueMember = "Id"}
+        fromView.DataSource = New DataView(choices, "", "Name DESC", DataViewRowState.CurrentRows)
+        html = Render(fromView, Table("1"))
+        Assert.True(html.IndexOf(">Two<") < html.IndexOf(">One<"))
+        Assert.Equal({"1"}, Selected(html))
+    End Sub
+
+    Private Function CountOf(ByVal text As String, ByVal part As String) As Integer
+        Return (text.Length - text.Replace(part, "").Length) \ part.Length
+    End Function
+
+End Class
+
+Public Class TextEditColumnTests
+
+    <Fact>
+    Public Sub ShowsEachRowsValue()
+        Assert.Equal({"Alpha", "Beta", ""}, TextValues(Render(New TextEditColumn With {.DataField = "Value"}, Table("Alpha", "Beta", DBNull.Value))))
+    End Sub
+
+End Class
+
+Public Class ColumnSizeTests
+
+    <Fact>
+    Public Sub SetSizeWinsOverTheFallback()
+        Dim unset As String = Render(New NumericColumn With {.DataField = "Value"}, Table(1))
+        Assert.Contains("height:15pt;width:100pt;", unset)
+
+        Dim sized As String = Render(New NumericColumn With {.DataField = "Value", .Height = Unit.Point(22), .Width = Unit.Point(60)}, Table(1))
+        Assert.Contains("height:22pt;width:60pt;", sized)
+
+        Assert.Contains("height:18pt;", Render(New UpDownColumn With {.DataField = "Value", .DataSource = New String() {"a"}}, Table("a")))
+        Assert.Contains("height:30pt;", Render(New UpDownColumn With {.DataField = "Value", .DataSource = New String() {"a"}, .Height = Unit.Point(30)}, Table("a")))
+
+        Assert.Contains("width:40pt;", Render(New CheckBoxColumn With {.DataField = "Value", .Width = Unit.Point(40)}, Table(True)))
+    End Sub
+
+End Class

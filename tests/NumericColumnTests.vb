@@ -1,0 +1,44 @@
+Imports DrareRen
+Imports Xunit
+
+Public Class NumericColumnTests
+
+    <Fact>
+    Public Sub ShowsValuesAndTheDefaultForNull()
+        Assert.Equal({"12.5", "7"}, TextValues(Render(New NumericColumn With {.DataField = "Value", .DefaultValue = 7}, Table(12.5, DBNull.Value))))
+    End Sub
+
+    <Fact>
+    Public Sub ScriptChecksTheRangeWithItsMessages()
+        Dim html As String = Render(New NumericColumn With {.DataField = "Value", .MinValue = 2, .MaxValue = 50}, Table(3))
+        Assert.Contains("if (l1011101 < 2) {", html)
+        Assert.Contains("alert('Min value is 2! Please reenter.');", html)
+        Assert.Contains("if (l1011101 > 50) {", html)
+        Assert.Contains("alert('Max value is 50! Please reenter.');", html)
+
+        html = Render(New NumericColumn With {.DataField = "Value", .MinValue = 2, .MaxValue = 50,
+                                              .ErrMessageMinValue = "Too small", .ErrMessageMaxValue = "Too big"}, Table(3))
+        Assert.Contains("alert('Too small');", html)
+        Assert.Contains("alert('Too big');", html)
+
+        html = Render(New NumericColumn With {.DataField = "Value", .MinValue = 2, .MaxValue = 50, .ErrMessageVisible = False}, Table(3))
+        Assert.Contains("if (l1011101 < 2) {", html)
+        Assert.DoesNotContain("alert(", html)
+    End Sub
+
+    <Fact>
+    Public Sub IntegerAndPositiveOnlyNarrowTheScript()
+        Dim plain As String = Render(New NumericColumn With {.DataField = "Value"}, Table(3))
+        Assert.Contains(".value.substr(l1110l01.length - 1, 1) ==", plain)
+        Assert.Contains("var l01O1111 = '45,47,", plain)
+        Assert.DoesNotContain("substr(0, 1) == '-'", plain)
+
+        Dim whole As String = Render(New NumericColumn With {.DataField = "Value", .IntegerOnly = True}, Table(3))
+        Assert.DoesNotContain(".value.substr(l1110l01.length - 1, 1) ==", whole)
+
+        Dim positive As String = Render(New NumericColumn With {.DataField = "Value", .PositiveOnly = True}, Table(3))
+        Assert.Contains("var l01O1111 = '47,", positive)
+        Assert.Contains("substr(0, 1) == '-'", positive)
+    End Sub
+
+End Class
