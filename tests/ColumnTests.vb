@@ -20,18 +20,14 @@ Public Class UpDownColumnTests
 
     <Fact>
     Public Sub ListsTableRowsAndSelectsTheRowsValue()
-        Dim choices As New DataTable
-        choices.Columns.Add("Id")
-        choices.Columns.Add("Name")
-        choices.Rows.Add("1", "One")
-        choices.Rows.Add("2", "Two")
         Dim column As New UpDownColumn With {.DataField = "Value", .DisplayMember = "Name", .ValueMember = "Id"}
-        column.DataSource = choices
+        column.DataSource = Choices()
 
         Dim html As String = Render(column, Table("2", "1"))
 
-        Assert.Equal(2, CountOf(html, "<option value=""""></option>"))
-        Assert.Contains(">One</option>", html)
+        Dim options = From m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(html, "<option(?: selected=""selected"")? value=""([^""]*)"">([^<]*)<")
+                      Select m.Groups(1).Value & "=" & m.Groups(2).Value
+        Assert.Equal({"=", "1=One", "2=Two", "=", "1=One", "2=Two"}, options.ToArray())
         Assert.Equal({"2", "1"}, Selected(html))
     End Sub
 
@@ -43,20 +39,20 @@ Public Class UpDownColumnTests
         Assert.DoesNotContain("<option value=""""></option>", html)
         Assert.Equal({"Green", "Red"}, Selected(html))
 
-        Dim choices As New DataTable
-        choices.Columns.Add("Id")
-        choices.Columns.Add("Name")
-        choices.Rows.Add("1", "One")
-        choices.Rows.Add("2", "Two")
         Dim fromView As New UpDownColumn With {.DataField = "Value", .DisplayMember = "Name", .ValueMember = "Id"}
-        fromView.DataSource = New DataView(choices, "", "Name DESC", DataViewRowState.CurrentRows)
+        fromView.DataSource = New DataView(Choices(), "", "Name DESC", DataViewRowState.CurrentRows)
         html = Render(fromView, Table("1"))
         Assert.True(html.IndexOf(">Two<") < html.IndexOf(">One<"))
         Assert.Equal({"1"}, Selected(html))
     End Sub
 
-    Private Function CountOf(ByVal text As String, ByVal part As String) As Integer
-        Return (text.Length - text.Replace(part, "").Length) \ part.Length
+    Private Function Choices() As DataTable
+        Dim result As New DataTable
+        result.Columns.Add("Id")
+        result.Columns.Add("Name")
+        result.Rows.Add("1", "One")
+        result.Rows.Add("2", "Two")
+        Return result
     End Function
 
 End Class
