@@ -14,7 +14,7 @@ Public Class DatePickerColumnTests
         Dim column As New DatePickerColumn With {.DataField = "Value", .Format = format, .DelimiterChar = "-", .yearGreaterThanPresentYear = 5}
         Dim grid As DataGrid = Bind(column, Table(New Date(2024, 3, 5)))
         Assert.Equal("05" & format.ToString, CType(grid.Items(0).Cells(0).Controls(0), WebControl).Attributes("tag"))
-        Assert.Equal({shown}, TextValues(Render(column, Table(New Date(2024, 3, 5)))))
+        Assert.Equal({shown}, TextValues(Html(grid)))
     End Sub
 
 End Class

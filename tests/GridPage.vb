@@ -18,8 +18,12 @@ Friend Module GridPage
     End Function
 
     Function Render(ByVal column As DataGridColumn, ByVal source As Object) As String
+        Return Html(Bind(column, source))
+    End Function
+
+    Function Html(ByVal grid As DataGrid) As String
         Dim writer As New StringWriter
-        Bind(column, source).RenderControl(New HtmlTextWriter(writer))
+        grid.RenderControl(New HtmlTextWriter(writer))
         Return writer.ToString()
     End Function
 
