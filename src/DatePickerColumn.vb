@@ -421,7 +421,10 @@ Partial Public Class DatePickerColumn
                 Dim tDate As String = ""
                 Try
                     If Not txtBox.Text.Equals(String.Empty) Then
-                        Dim sdate As Date = Convert.ToDateTime(txtBox.Text)
+                        ' A posted date is in the column's own format; bound text (ISO) is not, and is
+                        ' read by Convert.ToDateTime.
+                        Dim sdate As Date
+                        If Not Date.TryParseExact(Replace(txtBox.Text, Me.m_Delimiter, ""), Replace(Replace(Me.Format.ToString, "DD", "dd"), "Y", "y"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, sdate) Then sdate = Convert.ToDateTime(txtBox.Text)
                         Select Case Me.Format
                             Case DateFormats.MMDDYYYY
                                 Dim strArrayDate(4) As String
@@ -599,7 +602,7 @@ Partial Public Class DatePickerColumn
                 End If
 
 
-                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & System.Web.HttpUtility.JavaScriptStringEncode(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
                 output.WriteLine("		    l1110l01.value = '" & tDate & "';")
                 output.WriteLine("		    l1110l01.focus();")
                 output.WriteLine("		    return true;")
@@ -650,14 +653,14 @@ Partial Public Class DatePickerColumn
                     output.WriteLine("		var mYear = l1110l01.value.substr(0,4);")
                     output.WriteLine("		if (mYear.length < 4) {")
                 End If
-                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & System.Web.HttpUtility.JavaScriptStringEncode(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
                 output.WriteLine("			l1110l01.value = '" & tDate & "';")
                 output.WriteLine("			l1110l01.focus();")
                 output.WriteLine("		}")
 
                 output.WriteLine("		var l0110101Check = mMonth + " & renId & "l01O1l01 + mDay + " & renId & "l01O1l01 + mYear;")
                 output.WriteLine("		if (!" & renId & "l1101001(l0110101Check)) {")
-                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & CStr(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
+                If Me.ErrMessageVisible = True Then output.WriteLine("		alert('" & System.Web.HttpUtility.JavaScriptStringEncode(IIf(Me.ErrMsg = "", "Invalid Date! Please reenter.", Me.ErrMsg)) & "');")
                 output.WriteLine("			l1110l01.value = '" & tDate & "';")
                 output.WriteLine("			l1110l01.focus();")
                 output.WriteLine("			return true; }")
@@ -1001,8 +1004,8 @@ Partial Public Class DatePickerColumn
             .ErrMessageVisible = Me.ErrMessageVisible
             .ErrMessage = Me.ErrMsg
             Try
-                datepicker.txtBox.Text = dataItem.DataItem(Me.DataField)
-            Catch ex As System.IndexOutOfRangeException
+                datepicker.txtBox.Text = CDate(dataItem.DataItem(Me.DataField)).ToString("s")
+            Catch ex As System.Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 Throw New System.Exception("Specified DataField was not found.")
             Catch et As System.Exception
                 datepicker.txtBox.Text = ""

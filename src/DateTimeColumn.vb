@@ -380,7 +380,7 @@ Public Class DateTimeColumn
                 If Not (bfaceForeColor.Equals(Color.Empty)) Then .ForeColor = bfaceForeColor
                 If Not (bbackColor.Equals(Color.Empty)) Then .BackColor = bbackColor
                 If Not (bborderColor.Equals(Color.Empty)) Then .BorderColor = bborderColor
-                .Enabled = True
+                .Enabled = bEnabled
                 .Visible = bVisible
                 .Font.Bold = IIf(IsNothing(bbFont_Bold), cell.Font.Bold, bbFont_Bold)
                 .Font.Italic = IIf(IsNothing(bbFont_Italic), cell.Font.Italic, bbFont_Italic)
@@ -423,12 +423,12 @@ Public Class DateTimeColumn
 
             Try
 
-                .txtBox.Text = container.DataItem(bbtDataField)
+                .txtBox.Text = CDate(container.DataItem(bbtDataField)).ToString("s")
                 If ((bbtFormat = DateTimeFormats.HHMM12) Or (bbtFormat = DateTimeFormats.HHMMSS12)) Then
-                    lists.SelectedIndex = IIf(Convert.ToDateTime(.txtBox.Text).Hour > 12, 1, 0)
+                    lists.SelectedIndex = IIf(Convert.ToDateTime(.txtBox.Text).Hour >= 12, 1, 0)
                 End If
 
-            Catch dbIndexError As System.IndexOutOfRangeException
+            Catch dbIndexError As System.Exception When TypeOf dbIndexError Is IndexOutOfRangeException OrElse TypeOf dbIndexError Is ArgumentException
                 ' Specified DataField was not found.
                 Throw New Exception("Specified DataField was not found.")
 
@@ -592,7 +592,9 @@ Public Class DateTimeColumn
                         End Try
                         Dim dtForCheck As DateTime
                         If Not txtBox.Text.Equals(String.Empty) Then
-                            dtForCheck = Convert.ToDateTime(txtBox.Text)
+                            ' A posted date is in the column's own format (only the date formats' names
+                            ' read as patterns); bound text (ISO) and times are read by Convert.ToDateTime.
+                            If Not Date.TryParseExact(Replace(txtBox.Text, bbDelimiterChar, ""), Replace(Replace(bbformat.ToString, "DD", "dd"), "Y", "y"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtForCheck) Then dtForCheck = Convert.ToDateTime(txtBox.Text)
                         ElseIf blnIsDate Then
                             dtForCheck = CDate(bbDefaultValue)
                         End If
@@ -688,7 +690,7 @@ Public Class DateTimeColumn
                             output.WriteLine("    return false; }")
                             output.WriteLine("if (l0010101.length == 2 && parseInt(l0010111.value, 10) > 12) {")
                             output.WriteLine("  if (parseInt(l0010111.value, 10) > 15) {")
-                            output.WriteLine("    l0010111.value = '0' + l0010111.value.substr(0, 1) + " + strUniqID & "l01O1l01 + '0' + l0010111.value.substr(1) +'" + IIf(bbformat = DateTimeFormats.HHMMSS24, bbDelimiterChar, "") + "';")
+                            output.WriteLine("    l0010111.value = '0' + l0010111.value.substr(0, 1) + " + strUniqID & "l01O1l01 + '0' + l0010111.value.substr(1) +'" + IIf(bbformat = DateTimeFormats.HHMMSS12, bbDelimiterChar, "") + "';")
                             output.WriteLine("  }else{")
                             output.WriteLine("    l0010111.value = '0' + l0010111.value.substr(0, 1) + " + strUniqID & "l01O1l01 + l0010111.value.substr(1);}")
                             output.WriteLine("  return false; }")
@@ -735,7 +737,7 @@ Public Class DateTimeColumn
                             output.WriteLine("	    }")
 
                             If bberrMessageVisible Then
-                                output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
+                                output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg)) & "');")
                             End If
                             output.WriteLine("		l0010111.value = '" & strDateConcate & "';")
                             output.WriteLine("		l0010111.focus();")
@@ -748,7 +750,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		var l0010101Check = mHour + " & strUniqID & "l01O1l01 + mMinute + " & strUniqID & "l01O1l01 + mSecond;")
                             output.WriteLine("		if (!" & strUniqID & "l1101101(l0010101Check)) {")
                             If bberrMessageVisible Then
-                                output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
+                                output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg)) & "');")
                             End If
                             output.WriteLine("			l0010111.value = '" & strDateConcate & "';")
                             output.WriteLine("			l0010111.focus();")
@@ -770,7 +772,7 @@ Public Class DateTimeColumn
                             output.WriteLine("	    }")
 
                             If bberrMessageVisible Then
-                                output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
+                                output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg)) & "');")
                             End If
                             output.WriteLine("		l0010111.value = '" & strDateConcate & "';")
                             output.WriteLine("		l0010111.focus();")
@@ -782,7 +784,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		var l0010101Check = mHour + " & strUniqID & "l01O1l01 + mMinute;")
                             output.WriteLine("		if (!" & strUniqID & "l1101101(l0010101Check)) {")
                             If bberrMessageVisible Then
-                                output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
+                                output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg)) & "');")
                             End If
                             output.WriteLine("		    l0010111.value = '" & strDateConcate & "';")
                             output.WriteLine("			l0010111.focus();")
@@ -797,7 +799,7 @@ Public Class DateTimeColumn
                         End If
 
                         If bberrMessageVisible Then
-                            output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg) & "');")
+                            output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Time! Please reenter.", ErrMsg)) & "');")
                         End If
                         output.WriteLine("		    l0010111.value = '" & strDateConcate & "';")
                         output.WriteLine("			l0010111.focus();")
@@ -1020,7 +1022,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		    return false;}")
                         End If
                         If bberrMessageVisible Then
-                            output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
+                            output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg)) & "');")
                         End If
                         output.WriteLine("		    l1110l01.value = '" & strDateConcate & "';")
                         output.WriteLine("		    l1110l01.focus();")
@@ -1071,7 +1073,7 @@ Public Class DateTimeColumn
                             output.WriteLine("		if (mYear.length < 4) {")
                         End If
                         If bberrMessageVisible Then
-                            output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
+                            output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg)) & "');")
                         End If
                         output.WriteLine("			l1110l01.value = '" & strDateConcate & "';")
                         output.WriteLine("			l1110l01.focus();")
@@ -1079,7 +1081,7 @@ Public Class DateTimeColumn
                         output.WriteLine("		var l0110101Check = mMonth + " & strUniqID + "l01O1l01 + mDay + " & strUniqID & "l01O1l01 + mYear;")
                         output.WriteLine("		if (!" & strUniqID & "l1101001(l0110101Check)) {")
                         If bberrMessageVisible Then
-                            output.WriteLine("		alert('" & IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg) & "');")
+                            output.WriteLine("		alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Date! Please reenter.", ErrMsg)) & "');")
                         End If
                         output.WriteLine("			l1110l01.value = '" & strDateConcate & "';")
                         output.WriteLine("			l1110l01.focus();")

@@ -17,6 +17,16 @@ Public Class DatePickerColumnTests
         Assert.Equal({shown}, TextValues(Html(grid)))
     End Sub
 
+    <Fact>
+    Public Sub KeepsAPostedDayFirstDateOnAMonthFirstServer()
+        Dim html As String = InCulture("en-US", Function()
+                                                    Dim grid As DataGrid = Bind(New DatePickerColumn With {.DataField = "Value", .Format = DatePickerColumn.DateFormats.DDMMYYYY}, Table(New Date(2024, 11, 12), Now))
+                                                    CObj(grid.Items(1).Cells(0).Controls(0)).txtBox.Text = "05/12/2026"
+                                                    Return GridPage.Html(grid)
+                                                End Function)
+        Assert.Equal({"12/11/2024", "05/12/2026"}, TextValues(html))
+    End Sub
+
 End Class
 
 Public Class DateTimeColumnTests
@@ -37,13 +47,23 @@ Public Class DateTimeColumnTests
     End Sub
 
     <Theory>
-    <InlineData(DateTimeColumn.DateTimeFormats.HHMM12, "02:30", "09:05")>
-    <InlineData(DateTimeColumn.DateTimeFormats.HHMMSS12, "02:30:00", "09:05:00")>
-    Public Sub TwelveHourFormatsSelectAmOrPm(ByVal format As DateTimeColumn.DateTimeFormats, ByVal afternoon As String, ByVal morning As String)
+    <InlineData(DateTimeColumn.DateTimeFormats.HHMM12, "02:30", "09:05", "12:30")>
+    <InlineData(DateTimeColumn.DateTimeFormats.HHMMSS12, "02:30:00", "09:05:00", "12:30:00")>
+    Public Sub TwelveHourFormatsSelectAmOrPm(ByVal format As DateTimeColumn.DateTimeFormats, ByVal afternoon As String, ByVal morning As String, ByVal noon As String)
         Dim html As String = Render(New DateTimeColumn With {.DataField = "Value", .Format = format, .DelimiterChar = ":"},
-                                    Table(New Date(2024, 3, 5, 14, 30, 0), New Date(2024, 3, 5, 9, 5, 0)))
-        Assert.Equal({afternoon, morning}, TextValues(html))
-        Assert.Equal({"PM", "AM"}, Selected(html))
+                                    Table(New Date(2024, 3, 5, 14, 30, 0), New Date(2024, 3, 5, 9, 5, 0), New Date(2024, 3, 5, 12, 30, 0)))
+        Assert.Equal({afternoon, morning, noon}, TextValues(html))
+        Assert.Equal({"PM", "AM", "PM"}, Selected(html))
+    End Sub
+
+    <Fact>
+    Public Sub KeepsAPostedDayFirstDateOnAMonthFirstServer()
+        Dim html As String = InCulture("en-US", Function()
+                                                    Dim grid As DataGrid = Bind(New DateTimeColumn With {.DataField = "Value", .Format = DateTimeColumn.DateTimeFormats.DDMMYYYY}, Table(New Date(2024, 11, 12), Now))
+                                                    CObj(grid.Items(1).Cells(0).Controls(0)).txtBox.Text = "05/12/2026"
+                                                    Return GridPage.Html(grid)
+                                                End Function)
+        Assert.Equal({"12/11/2024", "05/12/2026"}, TextValues(html))
     End Sub
 
     <Theory>
@@ -57,8 +77,8 @@ Public Class DateTimeColumnTests
         Dim loud As String = Render(New DateTimeColumn With {.DataField = "Value", .Format = format}, Table(Now))
         Assert.Contains("alert('Invalid Time! Please reenter.');", loud)
 
-        Dim own As String = Render(New DateTimeColumn With {.DataField = "Value", .Format = format, .ErrMessage = "Bad time"}, Table(Now))
-        Assert.Contains("alert('Bad time');", own)
+        Dim own As String = Render(New DateTimeColumn With {.DataField = "Value", .Format = format, .ErrMessage = "That's no time"}, Table(Now))
+        Assert.Contains("alert('That\u0027s no time');", own)
         Assert.DoesNotContain("Invalid Time!", own)
     End Sub
 

@@ -36,6 +36,17 @@ Friend Module GridPage
         Return result
     End Function
 
+    ''' <summary>Runs read with the thread's culture set to name.</summary>
+    Function InCulture(Of T)(ByVal name As String, ByVal read As Func(Of T)) As T
+        Dim previous As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+        Try
+            Return read()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = previous
+        End Try
+    End Function
+
     ''' <summary>The value of each text box, in row order.</summary>
     Function TextValues(ByVal html As String) As String()
         Return (From m As Match In Regex.Matches(html, "<input type=""text""(?: value=""([^""]*)"")?")
