@@ -41,8 +41,8 @@ Public Class NumericColumn
 
     Dim _Integer As Boolean = False
     Dim _Positive As Boolean = False
-    Dim _MaxValue As Double = Nothing
-    Dim _MinValue As Double = Nothing
+    Dim _MaxValue As Double = Double.NaN
+    Dim _MinValue As Double = Double.NaN
     Dim _DecimalLength As Integer = 0
 
     Public Property DataField() As String
@@ -370,7 +370,7 @@ Public Class NumericColumn
 
             Try
                 .txtBox.Text = CType(item.DataItem, Object)(_DataField)
-            Catch X As IndexOutOfRangeException
+            Catch X As Exception When TypeOf X Is IndexOutOfRangeException OrElse TypeOf X Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
             Catch Exception As Exception
                 .txtBox.Text = ""
@@ -403,8 +403,8 @@ Public Class NumericColumn
 
         Dim _Integer As Boolean = False
         Dim _Positive As Boolean = False
-        Dim _MaxValue As Double = Nothing
-        Dim _MinValue As Double = Nothing
+        Dim _MaxValue As Double = Double.NaN
+        Dim _MinValue As Double = Double.NaN
         Dim _DecimalLength As Integer = 0
 
         Public Property MaxLength() As Integer
@@ -630,7 +630,7 @@ Public Class NumericColumn
                         output.WriteLine(vbTab & "if (l1011101.length > 0) {")
                         output.WriteLine(vbTab & "  l1011101 = parseFloat(l1011101);")
                         output.WriteLine(vbTab & "  if (isNaN(l1011101)) {")
-                        If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg) & "');")
+                        If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
                         output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
                         output.WriteLine(vbTab & vbTab & "l0110101.focus();")
                         output.WriteLine(vbTab & vbTab & "return false;")
@@ -638,17 +638,17 @@ Public Class NumericColumn
                         output.WriteLine(vbTab & "  l0110101.value = l1011101;")
                         output.WriteLine(vbTab & "}")
 
-                        If _MinValue <> Nothing Or _MaxValue <> Nothing Then
-                            If _MinValue <> Nothing Then
-                                output.WriteLine(" if (l1011101 < " & CStr(_MinValue) & ") {")
-                                If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsgMin = "", "Min value is " & CStr(_MinValue) & "! Please reenter.", ErrMsgMin) & "');")
+                        If Not Double.IsNaN(_MinValue) Or Not Double.IsNaN(_MaxValue) Then
+                            If Not Double.IsNaN(_MinValue) Then
+                                output.WriteLine(" if (l1011101 < " & _MinValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
+                                If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsgMin = "", "Min value is " & CStr(_MinValue) & "! Please reenter.", ErrMsgMin)) & "');")
                                 output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
                                 output.WriteLine(vbTab & vbTab & "return true;}")
                             End If
 
-                            If _MaxValue <> Nothing Then
-                                output.WriteLine(" if (l1011101 > " & CStr(_MaxValue) & ") {")
-                                If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsgMax = "", "Max value is " & CStr(_MaxValue) & "! Please reenter.", ErrMsgMax) & "');")
+                            If Not Double.IsNaN(_MaxValue) Then
+                                output.WriteLine(" if (l1011101 > " & _MaxValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
+                                If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsgMax = "", "Max value is " & CStr(_MaxValue) & "! Please reenter.", ErrMsgMax)) & "');")
                                 output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
                                 output.WriteLine(vbTab & vbTab & "return true;}")
                             End If
@@ -657,7 +657,7 @@ Public Class NumericColumn
                         If _DecimalLength <> Nothing AndAlso _DecimalLength > 0 Then
                             output.WriteLine("  if (l0110101.value.indexOf(" & NewID & "l01O110l) >= 0) {")
                             output.WriteLine("  " & vbTab & "if ((l1110l01.length - l0110101.value.indexOf(" & NewID & "l01O110l) - 1) > " & CStr(_DecimalLength) & ") {")
-                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg) & "');")
+                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
                             output.WriteLine(vbTab & vbTab & "  l0110101.value = '" & Default_Value & "';")
                             output.WriteLine("        return false; }")
                             output.WriteLine("}")
@@ -665,14 +665,14 @@ Public Class NumericColumn
 
                         If _Positive Then
                             output.WriteLine("if (l0110101.value.substr(0, 1) == '-') {")
-                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg) & "');")
+                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
                             output.WriteLine("    l0110101.value = '" & Default_Value & "';")
                             output.WriteLine("    return false; }")
                         End If
 
                         If _Integer Then
                             output.WriteLine("  if (l0110101.value.indexOf(" & NewID & "l01O110l) >= 0) {")
-                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg) & "');")
+                            If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
                             output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
                             output.WriteLine("      return false; }")
                         End If

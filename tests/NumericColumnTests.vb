@@ -17,13 +17,20 @@ Public Class NumericColumnTests
         Assert.Contains("alert('Max value is 50! Please reenter.');", html)
 
         html = Render(New NumericColumn With {.DataField = "Value", .MinValue = 2, .MaxValue = 50,
-                                              .ErrMessageMinValue = "Too small", .ErrMessageMaxValue = "Too big"}, Table(3))
-        Assert.Contains("alert('Too small');", html)
+                                              .ErrMessageMinValue = "It's too small", .ErrMessageMaxValue = "Too big"}, Table(3))
+        Assert.Contains("alert('It\u0027s too small');", html)
         Assert.Contains("alert('Too big');", html)
 
         html = Render(New NumericColumn With {.DataField = "Value", .MinValue = 2, .MaxValue = 50, .ErrMessageVisible = False}, Table(3))
         Assert.Contains("if (l1011101 < 2) {", html)
         Assert.DoesNotContain("alert(", html)
+
+        html = Render(New NumericColumn With {.DataField = "Value", .MinValue = 0}, Table(3))
+        Assert.Contains("if (l1011101 < 0) {", html)
+        Assert.DoesNotContain("if (l1011101 > ", html)
+
+        html = InCulture("de-DE", Function() Render(New NumericColumn With {.DataField = "Value", .MinValue = 1.5}, Table(3)))
+        Assert.Contains("if (l1011101 < 1.5) {", html)
     End Sub
 
     <Fact>
