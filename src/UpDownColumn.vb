@@ -299,14 +299,15 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
             End If
             Try
                 item = CType(cell.NamingContainer, DataGridItem)
-                selected = myDropDownList.Items.FindByValue(CType(item.DataItem(Me.strDataField), String))
-            Catch e1 As IndexOutOfRangeException
+                selected = myDropDownList.Items.FindByValue(Convert.ToString(item.DataItem(Me.strDataField)))
+            Catch e1 As Exception When TypeOf e1 Is IndexOutOfRangeException OrElse TypeOf e1 Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
             Catch e2 As Exception
-                Throw New Exception(e2.InnerException.ToString)
+                Throw New Exception(IIf(e2.InnerException Is Nothing, e2, e2.InnerException).ToString)
             End Try
             If Not selected Is Nothing Then selected.Selected = True
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Class

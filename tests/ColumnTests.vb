@@ -23,12 +23,21 @@ Public Class UpDownColumnTests
         Dim column As New UpDownColumn With {.DataField = "Value", .DisplayMember = "Name", .ValueMember = "Id"}
         column.DataSource = Choices()
 
-        Dim html As String = Render(column, Table("2", "1"))
+        Dim html As String = Render(column, Table("2", "1", DBNull.Value))
 
         Dim options = From m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(html, "<option(?: selected=""selected"")? value=""([^""]*)"">([^<]*)<")
                       Select m.Groups(1).Value & "=" & m.Groups(2).Value
-        Assert.Equal({"=", "1=One", "2=Two", "=", "1=One", "2=Two"}, options.ToArray())
-        Assert.Equal({"2", "1"}, Selected(html))
+        Assert.Equal({"=", "1=One", "2=Two", "=", "1=One", "2=Two", "=", "1=One", "2=Two"}, options.ToArray())
+        Assert.Equal({"2", "1", ""}, Selected(html))
+    End Sub
+
+    <Fact>
+    Public Sub ReportsAnUnknownSourceTypeOrField()
+        Dim numbers As New UpDownColumn With {.DataField = "Value", .DataSource = New Integer() {1, 2}}
+        Assert.Equal("Invalid DataSource type.", Assert.Throws(Of Exception)(Sub() Render(numbers, Table("1"))).Message)
+
+        Dim missing As New UpDownColumn With {.DataField = "Missing", .DataSource = New String() {"a"}}
+        Assert.Equal("Specified DataField was not found.", Assert.Throws(Of Exception)(Sub() Render(missing, Table("a"))).Message)
     End Sub
 
     <Fact>
