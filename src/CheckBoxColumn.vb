@@ -214,9 +214,9 @@ Public Class CheckBoxColumn
                 ' unconvertible value lands in the general catch, so the box is left unticked
                 ' instead of failing the bind.
                 .Checked = CBool(source.DataItem(Me._dataField))
-            Catch e1 As IndexOutOfRangeException
-                ' An IndexOutOfRangeException is taken to mean the field is missing from the row,
-                ' so it alone stops the bind. Every other error only clears the box.
+            Catch e1 As Exception When TypeOf e1 Is IndexOutOfRangeException OrElse TypeOf e1 Is ArgumentException
+                ' An IndexOutOfRangeException or an ArgumentException is taken to mean the field is
+                ' missing from the row, so only these stop the bind. Every other error only clears the box.
                 Throw New Exception("Specified DataField was not found.")
             Catch e2 As Exception
                 .Checked = False

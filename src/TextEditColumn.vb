@@ -373,9 +373,14 @@ Public Class TextEditColumn
 
             .Font.Size = IIf(_Font_Size.Equals(FontUnit.Point(0)), BindClass.Font.Size, _Font_Size)
 
+            .txtBox.MaxLength = _MaxLength
+            .txtBox.Rows = _Rows
+            .txtBox.TextMode = _TextMode
+            .txtBox.Wrap = _Wrap
+
             Try
                 .txtBox.Text = dataItemValue.DataItem(_DataField)
-            Catch ex As System.IndexOutOfRangeException
+            Catch ex As System.Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
             Catch ex As Exception
                 .txtBox.Text = ""
