@@ -166,16 +166,16 @@ Partial Public Class DataGridCommands
                                     ElseIf s = "HHMM12" Then
                                         Dim cbo As Object = CType(grid.Items(r), TableRow).Cells(column).Controls(1)
                                         ' The second control in the cell picks AM or PM. Index 1
-                                        ' adds 12 hours, so "03:15" becomes 15:15. The date and
-                                        ' seconds come from the stored value.
-                                        fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CInt(CType(txt.txtBox.Text.Substring(0, 2), Integer) + IIf(cbo.SelectedIndex = 1, 12, 0)), CType(txt.txtBox.Text.Substring(3, 2), Integer), fecha1.Second)
+                                        ' adds 12 hours, so "03:15" becomes 15:15, and "12" counts
+                                        ' as 0. The date and seconds come from the stored value.
+                                        fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CInt(CType(txt.txtBox.Text.Substring(0, 2), Integer) Mod 12 + IIf(cbo.SelectedIndex = 1, 12, 0)), CType(txt.txtBox.Text.Substring(3, 2), Integer), fecha1.Second)
                                     ElseIf s = "HHMM24" Then
                                         fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CType(txt.txtBox.Text.Substring(0, 2), Integer), CType(txt.txtBox.Text.Substring(3, 2), Integer), fecha1.Second)
                                     ElseIf s = "HHMMSS12" Then
                                         Dim cbo As Object = CType(grid.Items(r), TableRow).Cells(column).Controls(1)
                                         ' Seconds are read from position 6 to the end, as in
                                         ' "03:15:42".
-                                        fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CInt(CType(txt.txtBox.Text.Substring(0, 2), Integer) + IIf(cbo.SelectedIndex = 1, 12, 0)), CType(txt.txtBox.Text.Substring(3, 2), Integer), CType(txt.txtBox.Text.Substring(6), Integer))
+                                        fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CInt(CType(txt.txtBox.Text.Substring(0, 2), Integer) Mod 12 + IIf(cbo.SelectedIndex = 1, 12, 0)), CType(txt.txtBox.Text.Substring(3, 2), Integer), CType(txt.txtBox.Text.Substring(6), Integer))
                                     ElseIf s = "HHMMSS24" Then
                                         fecha = New Date(fecha1.Year, fecha1.Month, fecha1.Day, CType(txt.txtBox.Text.Substring(0, 2), Integer), CType(txt.txtBox.Text.Substring(3, 2), Integer), CType(txt.txtBox.Text.Substring(6), Integer))
                                     End If

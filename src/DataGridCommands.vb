@@ -101,15 +101,15 @@ Partial Public Class DataGridCommands
                                         dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "MMDDYY" Then
                                         ' The tag's first two characters are read as an integer
-                                        ' offset added to the current year. A two-digit year
-                                        ' greater than that sum goes in the 1900s; any other goes
+                                        ' offset added to the current year's last two digits. A
+                                        ' two-digit year greater than that sum goes in the 1900s; any other goes
                                         ' in the 2000s. Month is read from positions 0–1, day from
                                         ' 3–4 and year from 6–7.
-                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > (Now.Year Mod 100) + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "DDMMYYYY" Then
                                         dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "DDMMYY" Then
-                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > (Now.Year Mod 100) + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "YYYYMMDD" Then
                                         ' The year is read from positions 0–3, the month from 5–6
                                         ' and the day from 8–9.
@@ -145,20 +145,20 @@ Partial Public Class DataGridCommands
                                     If strTemp = "MMDDYYYY" Then
                                         dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "MMDDYY" Then
-                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > (Now.Year Mod 100) + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "DDMMYYYY" Then
                                         dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(6), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "DDMMYY" Then
-                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > Now.Year + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
+                                        dateSaveValue = New Date(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) + IIf(CInt(controlToEdit.txtBox.Text.Substring(6, 2)) > (Now.Year Mod 100) + CInt(controlToEdit.Attributes.item("tag").ToString.Substring(0, 2)), 1900, 2000), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(0, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "YYYYMMDD" Then
                                         dateSaveValue = New Date(controlToEdit.txtBox.Text.Substring(0, 4), controlToEdit.txtBox.Text.Substring(5, 2), controlToEdit.txtBox.Text.Substring(8, 2), dateCurrentValue.Hour, dateCurrentValue.Minute, dateCurrentValue.Second)
                                     ElseIf strTemp = "HHMM12" Then
                                         Dim AmPm As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(1)
                                         Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
                                         ' Controls(1) is the AM/PM selector, and index 1 adds 12,
-                                        ' so "07:30" gives 19:30. "12" with index 1 gives hour 24,
-                                        ' which New Date rejects, so the stored value is kept.
-                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Second)
+                                        ' so "07:30" gives 19:30. "12" counts as 0, so 12 AM is
+                                        ' midnight and 12 PM is noon.
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) Mod 12 + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), dateCurrentValue.Second)
                                     ElseIf strTemp = "HHMM24" Then
                                         Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
                                         ' The HHMM formats keep the stored seconds, while the
@@ -167,7 +167,7 @@ Partial Public Class DataGridCommands
                                     ElseIf strTemp = "HHMMSS12" Then
                                         Dim AmPm As Object = CType(CType(e.Item, TableRow).Cells(intTemp), Control).Controls(1)
                                         Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
-                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(6))
+                                        dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, CInt(controlToEdit.txtBox.Text.Substring(0, 2)) Mod 12 + IIf(AmPm.SelectedIndex = 1, 12, 0), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(6))
                                     ElseIf strTemp = "HHMMSS24" Then
                                         Dim strTempYear As Integer = dateCurrentValue.Year : Dim strTempMonth As Integer = dateCurrentValue.Month : Dim strTempDay As Integer = dateCurrentValue.Day
                                         dateSaveValue = New Date(strTempYear, strTempMonth, strTempDay, controlToEdit.txtBox.Text.Substring(0, 2), controlToEdit.txtBox.Text.Substring(3, 2), controlToEdit.txtBox.Text.Substring(6))
