@@ -19,11 +19,7 @@ Public Class DatePickerColumnTests
 
     <Fact>
     Public Sub KeepsAPostedDayFirstDateOnAMonthFirstServer()
-        Dim html As String = InCulture("en-US", Function()
-                                                    Dim grid As DataGrid = Bind(New DatePickerColumn With {.DataField = "Value", .Format = DatePickerColumn.DateFormats.DDMMYYYY}, Table(New Date(2024, 11, 12), Now))
-                                                    CObj(grid.Items(1).Cells(0).Controls(0)).txtBox.Text = "05/12/2026"
-                                                    Return GridPage.Html(grid)
-                                                End Function)
+        Dim html As String = RenderWithPostedDate(New DatePickerColumn With {.DataField = "Value", .Format = DatePickerColumn.DateFormats.DDMMYYYY})
         Assert.Equal({"12/11/2024", "05/12/2026"}, TextValues(html))
     End Sub
 
@@ -58,11 +54,7 @@ Public Class DateTimeColumnTests
 
     <Fact>
     Public Sub KeepsAPostedDayFirstDateOnAMonthFirstServer()
-        Dim html As String = InCulture("en-US", Function()
-                                                    Dim grid As DataGrid = Bind(New DateTimeColumn With {.DataField = "Value", .Format = DateTimeColumn.DateTimeFormats.DDMMYYYY}, Table(New Date(2024, 11, 12), Now))
-                                                    CObj(grid.Items(1).Cells(0).Controls(0)).txtBox.Text = "05/12/2026"
-                                                    Return GridPage.Html(grid)
-                                                End Function)
+        Dim html As String = RenderWithPostedDate(New DateTimeColumn With {.DataField = "Value", .Format = DateTimeColumn.DateTimeFormats.DDMMYYYY})
         Assert.Equal({"12/11/2024", "05/12/2026"}, TextValues(html))
     End Sub
 

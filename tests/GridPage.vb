@@ -47,6 +47,18 @@ Friend Module GridPage
         End Try
     End Function
 
+    ''' <summary>
+    ''' On a month-first (en-US) server, binds 12 Nov 2024 and a second row, posts "05/12/2026" into
+    ''' the second row's box as a postback would, and renders.
+    ''' </summary>
+    Function RenderWithPostedDate(ByVal column As DataGridColumn) As String
+        Return InCulture("en-US", Function()
+                                      Dim grid As DataGrid = Bind(column, Table(New Date(2024, 11, 12), Now))
+                                      CObj(grid.Items(1).Cells(0).Controls(0)).txtBox.Text = "05/12/2026"
+                                      Return Html(grid)
+                                  End Function)
+    End Function
+
     ''' <summary>The value of each text box, in row order.</summary>
     Function TextValues(ByVal html As String) As String()
         Return (From m As Match In Regex.Matches(html, "<input type=""text""(?: value=""([^""]*)"")?")
