@@ -158,7 +158,7 @@ Public Class CheckBoxColumn
                     .ToolTip = Me._toolTip
 
                     service = New CommandService
-                    .Height = service.Heignt(Me._height, cell.Height)
+                    .Height = service.Height(Me._height, cell.Height)
                     .Width = service.Width(Me._width, cell.Width)
 
                     ' CheckBoxControl
@@ -202,7 +202,7 @@ Public Class CheckBoxColumn
             .ToolTip = Me._toolTip
 
             service = New CommandService
-            .Height = service.Heignt(Me._height, dataCell.Height)
+            .Height = service.Height(Me._height, dataCell.Height)
             .Width = service.Width(Me._width, dataCell.Width)
 
             ' CheckBoxControl

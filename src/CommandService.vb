@@ -8,7 +8,7 @@ Friend Class CommandService
     ''' <summary>
     ''' The height set on the column, or DefaultHeight when the column's is Unit.Empty.
     ''' </summary>
-    Public Function Heignt(ByVal ColumnHeight As Unit, ByVal DefaultHeight As Unit) As Unit
+    Public Function Height(ByVal ColumnHeight As Unit, ByVal DefaultHeight As Unit) As Unit
         If ColumnHeight.Equals(Unit.Empty) Then Return DefaultHeight
         Return ColumnHeight
     End Function

@@ -940,7 +940,7 @@ Partial Public Class DatePickerColumn
                 datepicker.BorderStyle = Me.BorderStyle
 
                 Dim cs As CommandService = New CommandService
-                datepicker.Height = cs.Heignt(Me.Height, Unit.Point(15))
+                datepicker.Height = cs.Height(Me.Height, Unit.Point(15))
                 datepicker.Width = cs.Width(Me.Width, Unit.Point(100))
                 datepicker.ButtonWidth = Me.ButtonWidth
                 datepicker.yearGreaterThanPresentYear = Me.yearGreaterThanPresentYear
@@ -981,7 +981,7 @@ Partial Public Class DatePickerColumn
             .BorderStyle = Me.BorderStyle
 
             Dim cs As CommandService = New CommandService
-            .Height = cs.Heignt(Me.Height, Unit.Point(15))
+            .Height = cs.Height(Me.Height, Unit.Point(15))
             .Width = cs.Width(Me.Width, Unit.Point(100))
             .ButtonWidth = Me.ButtonWidth
             .yearGreaterThanPresentYear = Me.yearGreaterThanPresentYear

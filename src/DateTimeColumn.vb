@@ -374,7 +374,7 @@ Public Class DateTimeColumn
                 .Items.Add("AM")
                 .Items.Add("PM")
                 Dim cmdutility As New CommandService
-                .Height = cmdutility.Heignt(bHeight, Unit.Point(15))
+                .Height = cmdutility.Height(bHeight, Unit.Point(15))
 
                 .Width = cmdutility.Width(Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)), Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)))
                 If Not (bfaceForeColor.Equals(Color.Empty)) Then .ForeColor = bfaceForeColor
@@ -400,7 +400,7 @@ Public Class DateTimeColumn
             If Not (bborderColor.Equals(Color.Empty)) Then .BorderColor = bborderColor
             .BorderStyle = bborderStyle
             Dim cmd As New CommandService
-            .Height = cmd.Heignt(bHeight, Unit.Point(15))
+            .Height = cmd.Height(bHeight, Unit.Point(15))
             .Width = cmd.Width(bWidth, Unit.Point(100))
             .ToolTip = bToolTip
             .Enabled = bEnabled

@@ -338,7 +338,7 @@ Public Class NumericColumn
             .BorderStyle = C_BorderStyle
 
             Dim mission As New CommandService
-            .Height = mission.Heignt(P_Height, Unit.Point(15))
+            .Height = mission.Height(P_Height, Unit.Point(15))
             .Width = mission.Width(P_Width, Unit.Point(100))
             .ToolTip = P_ToolTip
             .Enabled = P_Enabled

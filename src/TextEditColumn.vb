@@ -304,7 +304,7 @@ Public Class TextEditColumn
                     .BorderStyle = _BorderStyle
 
                     Dim cs As New CommandService
-                    .Height = cs.Heignt(_Height, Unit.Point(15))
+                    .Height = cs.Height(_Height, Unit.Point(15))
                     .Width = cs.Width(_Width, Unit.Point(100))
                     .ButtonWidth = _ButtonWidth
 
@@ -355,7 +355,7 @@ Public Class TextEditColumn
             .BorderStyle = _BorderStyle
 
             Dim cs As New CommandService
-            .Height = cs.Heignt(_Height, Unit.Point(15))
+            .Height = cs.Height(_Height, Unit.Point(15))
             .Width = cs.Width(_Width, Unit.Point(100))
             .ButtonWidth = _ButtonWidth
 

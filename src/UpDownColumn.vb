@@ -256,7 +256,7 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
             .BorderStyle = Me.style
 
             Dim service As New CommandService
-            .Height = service.Heignt(Me.height_t, Unit.Point(18))
+            .Height = service.Height(Me.height_t, Unit.Point(18))
             .Width = service.Width(Me.width_t, cell.Width)
             If Me.strRowsNumber > 0 Then .Rows = Me.strRowsNumber
 
