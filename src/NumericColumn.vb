@@ -582,98 +582,98 @@ Public Class NumericColumn
                         output.WriteLine("<script>")
                         output.WriteLine("over=0")
 
-                        .Attributes.Add("onKeyUp", NewID & "l01101l1(this,this.value,event,false)")
-                        .Attributes.Add("onBlur", NewID & "l01101l1(this,this.value,event,true)")
+                        .Attributes.Add("onKeyUp", NewID & "checkNumber(this,this.value,event,false)")
+                        .Attributes.Add("onBlur", NewID & "checkNumber(this,this.value,event,true)")
 
                         If _DelimiterChar = "" Then _DelimiterChar = "."
                         If _DelimiterChar.Length > 1 Then _DelimiterChar = Mid(_DelimiterChar, 1, 1)
 
-                        output.WriteLine("var " & NewID & "l01O110l = '" & _DelimiterChar & "';")
+                        output.WriteLine("var " & NewID & "delimiter = '" & _DelimiterChar & "';")
                         output.WriteLine("var " & NewID & "err = 0;")
-                        output.WriteLine("function " & NewID & "l01101l1(l0110101, l1110l01, e, l0101111) {")
-                        output.WriteLine("var lO1O1l01 = (window.Event) ? e.which : e.keyCode;")
+                        output.WriteLine("function " & NewID & "checkNumber(box, text, e, leaving) {")
+                        output.WriteLine("var key = (window.Event) ? e.which : e.keyCode;")
 
                         If Not _Integer Then
-                            output.WriteLine("if (l0110101.value.substr(l1110l01.length - 1, 1) == " & NewID & "l01O110l) {")
-                            output.WriteLine("  if (l0110101.value.indexOf(" & NewID & "l01O110l) == l1110l01.length - 1) {")
+                            output.WriteLine("if (box.value.substr(text.length - 1, 1) == " & NewID & "delimiter) {")
+                            output.WriteLine("  if (box.value.indexOf(" & NewID & "delimiter) == text.length - 1) {")
                             output.WriteLine("      return false; }")
                             output.WriteLine("}")
                         End If
 
                         If Not _Positive Then
-                            output.WriteLine("if ((l1110l01.length == 1) && l0110101.value == '-') {")
+                            output.WriteLine("if ((text.length == 1) && box.value == '-') {")
                             output.WriteLine("    return false; }")
                         End If
 
                         If _DecimalLength <> 0 AndAlso _DecimalLength > 0 Then
-                            output.WriteLine("if (l0110101.value.indexOf(" & NewID & "l01O110l) >= 0) {")
-                            output.WriteLine("  if ((l1110l01.length - l0110101.value.indexOf(" & NewID & "l01O110l) - 1) > " & CStr(_DecimalLength) & ") {")
-                            output.WriteLine(vbTab & "    l0110101.value = l0110101.value.substr(0, (l1110l01.length-1)); }")
+                            output.WriteLine("if (box.value.indexOf(" & NewID & "delimiter) >= 0) {")
+                            output.WriteLine("  if ((text.length - box.value.indexOf(" & NewID & "delimiter) - 1) > " & CStr(_DecimalLength) & ") {")
+                            output.WriteLine(vbTab & "    box.value = box.value.substr(0, (text.length-1)); }")
                             output.WriteLine("}")
                         End If
 
-                        output.WriteLine("var l0lO1111 = ' abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ/" & IIf(_Positive, "-", "") & "'")
+                        output.WriteLine("var letters = ' abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ/" & IIf(_Positive, "-", "") & "'")
 
-                        output.WriteLine("if (l0lO1111.indexOf(l1110l01) >= 1) {")
-                        output.WriteLine(vbTab & "l0110101.value = l0110101.value.substr(0, (l1110l01.length-1));")
+                        output.WriteLine("if (letters.indexOf(text) >= 1) {")
+                        output.WriteLine(vbTab & "box.value = box.value.substr(0, (text.length-1));")
                         output.WriteLine(vbTab & "return false; }")
-                        output.WriteLine("if (lO1O1l01 == 8)")
+                        output.WriteLine("if (key == 8)")
 
                         output.WriteLine(vbTab & "{ return false; }")
                         output.WriteLine("else {")
-                        output.WriteLine("var l01O1111 = '" & IIf(_Positive, "", "45,") & "47,48,49,50,51,52,53,54,55,56,57,58,59,95,96,97,98,99,100,101,102,103,104,105';")
+                        output.WriteLine("var keyCodes = '" & IIf(_Positive, "", "45,") & "47,48,49,50,51,52,53,54,55,56,57,58,59,95,96,97,98,99,100,101,102,103,104,105';")
 
-                        output.WriteLine("if (l01O1111.indexOf(lO1O1l01) != -1) {")
+                        output.WriteLine("if (keyCodes.indexOf(key) != -1) {")
 
-                        output.WriteLine(" if (l0101111) {")
-                        output.WriteLine(vbTab & "var l1011101 = l0110101.value.replace('" & _DelimiterChar & "','.');")
-                        output.WriteLine(vbTab & "if (l1011101.length > 0) {")
-                        output.WriteLine(vbTab & "  l1011101 = parseFloat(l1011101);")
-                        output.WriteLine(vbTab & "  if (isNaN(l1011101)) {")
+                        output.WriteLine(" if (leaving) {")
+                        output.WriteLine(vbTab & "var number = box.value.replace('" & _DelimiterChar & "','.');")
+                        output.WriteLine(vbTab & "if (number.length > 0) {")
+                        output.WriteLine(vbTab & "  number = parseFloat(number);")
+                        output.WriteLine(vbTab & "  if (isNaN(number)) {")
                         If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
-                        output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
-                        output.WriteLine(vbTab & vbTab & "l0110101.focus();")
+                        output.WriteLine(vbTab & vbTab & "box.value = '" & Default_Value & "';")
+                        output.WriteLine(vbTab & vbTab & "box.focus();")
                         output.WriteLine(vbTab & vbTab & "return false;")
                         output.WriteLine("    }")
-                        output.WriteLine(vbTab & "  l0110101.value = l1011101;")
+                        output.WriteLine(vbTab & "  box.value = number;")
                         output.WriteLine(vbTab & "}")
 
                         If Not Double.IsNaN(_MinValue) Or Not Double.IsNaN(_MaxValue) Then
                             If Not Double.IsNaN(_MinValue) Then
-                                output.WriteLine(" if (l1011101 < " & _MinValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
+                                output.WriteLine(" if (number < " & _MinValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
                                 If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsgMin = "", "Min value is " & CStr(_MinValue) & "! Please reenter.", ErrMsgMin)) & "');")
-                                output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
+                                output.WriteLine(vbTab & vbTab & "box.value = '" & Default_Value & "';")
                                 output.WriteLine(vbTab & vbTab & "return true;}")
                             End If
 
                             If Not Double.IsNaN(_MaxValue) Then
-                                output.WriteLine(" if (l1011101 > " & _MaxValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
+                                output.WriteLine(" if (number > " & _MaxValue.ToString(Globalization.CultureInfo.InvariantCulture) & ") {")
                                 If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsgMax = "", "Max value is " & CStr(_MaxValue) & "! Please reenter.", ErrMsgMax)) & "');")
-                                output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
+                                output.WriteLine(vbTab & vbTab & "box.value = '" & Default_Value & "';")
                                 output.WriteLine(vbTab & vbTab & "return true;}")
                             End If
                         End If
 
                         If _DecimalLength <> Nothing AndAlso _DecimalLength > 0 Then
-                            output.WriteLine("  if (l0110101.value.indexOf(" & NewID & "l01O110l) >= 0) {")
-                            output.WriteLine("  " & vbTab & "if ((l1110l01.length - l0110101.value.indexOf(" & NewID & "l01O110l) - 1) > " & CStr(_DecimalLength) & ") {")
+                            output.WriteLine("  if (box.value.indexOf(" & NewID & "delimiter) >= 0) {")
+                            output.WriteLine("  " & vbTab & "if ((text.length - box.value.indexOf(" & NewID & "delimiter) - 1) > " & CStr(_DecimalLength) & ") {")
                             If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
-                            output.WriteLine(vbTab & vbTab & "  l0110101.value = '" & Default_Value & "';")
+                            output.WriteLine(vbTab & vbTab & "  box.value = '" & Default_Value & "';")
                             output.WriteLine("        return false; }")
                             output.WriteLine("}")
                         End If
 
                         If _Positive Then
-                            output.WriteLine("if (l0110101.value.substr(0, 1) == '-') {")
+                            output.WriteLine("if (box.value.substr(0, 1) == '-') {")
                             If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
-                            output.WriteLine("    l0110101.value = '" & Default_Value & "';")
+                            output.WriteLine("    box.value = '" & Default_Value & "';")
                             output.WriteLine("    return false; }")
                         End If
 
                         If _Integer Then
-                            output.WriteLine("  if (l0110101.value.indexOf(" & NewID & "l01O110l) >= 0) {")
+                            output.WriteLine("  if (box.value.indexOf(" & NewID & "delimiter) >= 0) {")
                             If ErrMessageVisible Then output.WriteLine(vbTab & vbTab & "alert('" & HttpUtility.JavaScriptStringEncode(IIf(ErrMsg = "", "Invalid Number! Please reenter.", ErrMsg)) & "');")
-                            output.WriteLine(vbTab & vbTab & "l0110101.value = '" & Default_Value & "';")
+                            output.WriteLine(vbTab & vbTab & "box.value = '" & Default_Value & "';")
                             output.WriteLine("      return false; }")
                         End If
 
@@ -681,7 +681,7 @@ Public Class NumericColumn
                         output.WriteLine(vbTab & "return false;")
                         output.WriteLine("}")
                         output.WriteLine("else {")
-                        output.WriteLine(vbTab & "l0110101.value = l0110101.value.substr(0, (l1110l01.length-1));")
+                        output.WriteLine(vbTab & "box.value = box.value.substr(0, (text.length-1));")
                         output.WriteLine(vbTab & "return false; }")
                         output.WriteLine("}")
                         output.WriteLine("}")
