@@ -110,10 +110,10 @@ Public Class TextEditColumn
 
     Public Property Rows() As Integer
         Get
-            Return _ROws
+            Return _Rows
         End Get
         Set(ByVal Value As Integer)
-            _ROws = Value
+            _Rows = Value
         End Set
     End Property
 
@@ -276,7 +276,7 @@ Public Class TextEditColumn
 
         MyBase.InitializeCell(cell, columnIndex, itemType)
 
-        Dim BindClass As Object = Nothing
+        Dim dataCell As Object = Nothing
 
         Select Case itemType
 
@@ -287,11 +287,11 @@ Public Class TextEditColumn
                 ' Row all element
             Case ListItemType.Item, ListItemType.AlternatingItem, ListItemType.EditItem
 
-                BindClass = cell
+                dataCell = cell
 
-                Dim MyEditBox As EditBoxClass = New EditBoxClass
+                Dim editBox As EditBoxClass = New EditBoxClass
 
-                With MyEditBox
+                With editBox
                     If _ForeColor.Equals(Drawing.Color.Empty) = False Then .ForeColor = _ForeColor
                     If _BackColor.Equals(Drawing.Color.Empty) = False Then .BackColor = _BackColor
                     If _BorderColor.Equals(Drawing.Color.Empty) = False Then .BorderColor = _BorderColor
@@ -325,10 +325,10 @@ Public Class TextEditColumn
 
                 End With
 
-                cell.Controls.Add(MyEditBox)
+                cell.Controls.Add(editBox)
         End Select
 
-        If IsNothing(BindClass) = False Then AddHandler cell.DataBinding, AddressOf Me.BindEdit
+        If IsNothing(dataCell) = False Then AddHandler cell.DataBinding, AddressOf Me.BindEdit
 
     End Sub
 
@@ -336,13 +336,13 @@ Public Class TextEditColumn
 
     Private Sub BindEdit(ByVal sender As Object, ByVal e As EventArgs)
 
-        Dim BindClass As TableCell = CType(sender, TableCell)
-        Dim dataItemValue As DataGridItem = CType(BindClass.NamingContainer, DataGridItem)
-        Dim MyEditBox As EditBoxClass = CType(BindClass.Controls(0), EditBoxClass)
+        Dim cell As TableCell = CType(sender, TableCell)
+        Dim item As DataGridItem = CType(cell.NamingContainer, DataGridItem)
+        Dim editBox As EditBoxClass = CType(cell.Controls(0), EditBoxClass)
 
         ' Content cell 
 
-        With MyEditBox
+        With editBox
             If _ForeColor.Equals(Drawing.Color.Empty) = False Then .ForeColor = _ForeColor
             If _BackColor.Equals(Drawing.Color.Empty) = False Then .BackColor = _BackColor
             If _BorderColor.Equals(Drawing.Color.Empty) = False Then .BorderColor = _BorderColor
@@ -364,14 +364,14 @@ Public Class TextEditColumn
             .ToolTip = _ToolTip
             .Enabled = _Enabled
             .Visible = _VisibleBox
-            .Font.Bold = IIf(IsNothing(_Font_Bold), BindClass.Font.Bold, _Font_Bold)
-            .Font.Italic = IIf(IsNothing(_Font_Italic), BindClass.Font.Italic, _Font_Italic)
-            .Font.Overline = IIf(IsNothing(_Font_Overline), BindClass.Font.Overline, _Font_Overline)
-            .Font.Strikeout = IIf(IsNothing(_Font_Strikeout), BindClass.Font.Strikeout, _Font_Strikeout)
-            .Font.Underline = IIf(IsNothing(_Font_Underline), BindClass.Font.Underline, _Font_Underline)
-            .Font.Name = IIf(IsNothing(_Font_Name), BindClass.Font.Name, _Font_Name)
+            .Font.Bold = IIf(IsNothing(_Font_Bold), cell.Font.Bold, _Font_Bold)
+            .Font.Italic = IIf(IsNothing(_Font_Italic), cell.Font.Italic, _Font_Italic)
+            .Font.Overline = IIf(IsNothing(_Font_Overline), cell.Font.Overline, _Font_Overline)
+            .Font.Strikeout = IIf(IsNothing(_Font_Strikeout), cell.Font.Strikeout, _Font_Strikeout)
+            .Font.Underline = IIf(IsNothing(_Font_Underline), cell.Font.Underline, _Font_Underline)
+            .Font.Name = IIf(IsNothing(_Font_Name), cell.Font.Name, _Font_Name)
 
-            .Font.Size = IIf(_Font_Size.Equals(FontUnit.Point(0)), BindClass.Font.Size, _Font_Size)
+            .Font.Size = IIf(_Font_Size.Equals(FontUnit.Point(0)), cell.Font.Size, _Font_Size)
 
             .txtBox.MaxLength = _MaxLength
             .txtBox.Rows = _Rows
@@ -379,7 +379,7 @@ Public Class TextEditColumn
             .txtBox.Wrap = _Wrap
 
             Try
-                .txtBox.Text = dataItemValue.DataItem(_DataField)
+                .txtBox.Text = item.DataItem(_DataField)
             Catch ex As System.Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
             Catch ex As Exception
@@ -426,13 +426,13 @@ Public Class TextEditColumn
             End Set
         End Property
 
-        Private _setFocus As Boolean = False
+        Private _ReadOnlyBox As Boolean = False
         Public Property ReadOnlyBox() As Boolean
             Get
-                Return _setFocus
+                Return _ReadOnlyBox
             End Get
             Set(ByVal Value As Boolean)
-                _setFocus = Value
+                _ReadOnlyBox = Value
             End Set
         End Property
 
@@ -488,7 +488,7 @@ Public Class TextEditColumn
                             .Height = Height
                             .Width = System.Web.UI.WebControls.Unit.Point(Width.Value - _ButtonWidth + 1.5)
                             .Enabled = Enabled
-                            .ReadOnly = _setFocus
+                            .ReadOnly = _ReadOnlyBox
                             .ForeColor = ForeColor
                             .BackColor = BackColor
                             .BorderColor = BorderColor
@@ -506,14 +506,14 @@ Public Class TextEditColumn
                     Catch ex As Exception
                     End Try
 
-                    Dim myclientip As String = Me.UniqueID.Replace(":", "_").Replace("$", "_")
-                    Dim mybuttonid As String = myclientip & "btn"
-                    Dim myfuncton As String = myclientip & "setfocusonclick()"
+                    Dim idPrefix As String = Me.UniqueID.Replace(":", "_").Replace("$", "_")
+                    Dim buttonId As String = idPrefix & "btn"
+                    Dim focusFunction As String = idPrefix & "setfocusonclick()"
 
                     ' Send List of TextBox to special page
 
                     output.WriteLine("<script" & Chr(_cmd_set.Text - 1 - CInt(first.Text / _file_info / 10)))
-                    output.WriteLine("function " & myfuncton)
+                    output.WriteLine("function " & focusFunction)
                     output.WriteLine("{")
                     output.WriteLine("var l0l1011l = document.all('" & Me.UniqueID & rx("System.DataGrid").Text & "0').value;")
 
@@ -526,10 +526,10 @@ Public Class TextEditColumn
                     output.WriteLine("}")
                     output.WriteLine("</script" & Chr(_cmd_set.Text - 1 - CInt(first.Text / _file_info / 10)))
                     txtBox.RenderControl(output)
-                    output.Write("<button id='" & (mybuttonid) & "' style='POSITION:absolute;height:" & _
+                    output.Write("<button id='" & buttonId & "' style='POSITION:absolute;height:" & _
                         (Height.Value + 1.5).ToString() & "pt;" & _
                         "width:" & (_ButtonWidth).ToString() & "pt;" & _
-                        "font-family:webdings;font-size:XX-Small;' onclick='" & (myfuncton) & "'" & _
+                        "font-family:webdings;font-size:XX-Small;' onclick='" & focusFunction & "'" & _
                         Chr(_cmd_set.Text - 1 - CInt(first.Text / _file_info / 10)))
 
                     output.Write("3")
