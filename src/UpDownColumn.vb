@@ -39,35 +39,35 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
     End Property
 
     '
-    Private strForeColor As System.Drawing.Color = System.Drawing.Color.Empty
-    Private strBackColor As System.Drawing.Color = System.Drawing.Color.Empty
+    Private foreColor_t As System.Drawing.Color = System.Drawing.Color.Empty
+    Private backColor_t As System.Drawing.Color = System.Drawing.Color.Empty
 
     Public Property ForeColor() As System.Drawing.Color
         Get
-            Return strForeColor
+            Return foreColor_t
         End Get
         Set(ByVal Value As System.Drawing.Color)
-            strForeColor = Value
+            foreColor_t = Value
         End Set
     End Property
 
     Public Property BackColor() As System.Drawing.Color
         Get
-            Return strBackColor
+            Return backColor_t
         End Get
         Set(ByVal Value As System.Drawing.Color)
-            strBackColor = Value
+            backColor_t = Value
         End Set
     End Property
 
     '
-    Dim strBorderColor As System.Drawing.Color = System.Drawing.Color.Empty
+    Dim borderColor_t As System.Drawing.Color = System.Drawing.Color.Empty
     Public Property BorderColor() As System.Drawing.Color
         Get
-            Return strBorderColor
+            Return borderColor_t
         End Get
         Set(ByVal Value As System.Drawing.Color)
-            strBorderColor = Value
+            borderColor_t = Value
         End Set
     End Property
 
@@ -94,13 +94,13 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
     End Property
 
     '
-    Dim strRowsNumber As Integer = 0
+    Dim rows_t As Integer = 0
     Public Property Rows() As Integer
         Get
-            Return strRowsNumber
+            Return rows_t
         End Get
         Set(ByVal Value As Integer)
-            strRowsNumber = Value
+            rows_t = Value
         End Set
     End Property
 
@@ -228,37 +228,37 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
     '
     Public Overrides Sub InitializeCell(ByVal cell As System.Web.UI.WebControls.TableCell, ByVal columnIndex As Integer, ByVal itemType As System.Web.UI.WebControls.ListItemType)
         MyBase.InitializeCell(cell, columnIndex, itemType)
-        Dim templateSource As Object = Nothing
+        Dim dataCell As Object = Nothing
         Select Case itemType
             Case ListItemType.Header
                 cell.Text = HeaderText
             Case ListItemType.Item, ListItemType.EditItem, ListItemType.AlternatingItem
-                templateSource = cell
+                dataCell = cell
 
                 Dim upDownBox As New ListBox
                 cell.Controls.Add(upDownBox)
         End Select
 
-        If Not IsNothing(templateSource) Then
+        If Not IsNothing(dataCell) Then
             AddHandler cell.DataBinding, AddressOf cell_DataBinding
         End If
     End Sub
     Private Sub cell_DataBinding(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim cell As TableCell = CType(sender, TableCell)
         Dim item As DataGridItem = CType(cell.NamingContainer, DataGridItem)
-        Dim myDropDownList As ListBox = CType(cell.Controls.Item(0), ListBox)
+        Dim upDownBox As ListBox = CType(cell.Controls.Item(0), ListBox)
 
-        With myDropDownList
+        With upDownBox
             .SelectionMode = ListSelectionMode.Single
-            If Not Me.strForeColor.Equals(System.Drawing.Color.Empty) Then .ForeColor = Me.strForeColor
-            If Not Me.strBackColor.Equals(System.Drawing.Color.Empty) Then .BackColor = Me.strBackColor
-            If Not Me.strBorderColor.Equals(System.Drawing.Color.Empty) Then .BorderColor = Me.strBorderColor
+            If Not Me.foreColor_t.Equals(System.Drawing.Color.Empty) Then .ForeColor = Me.foreColor_t
+            If Not Me.backColor_t.Equals(System.Drawing.Color.Empty) Then .BackColor = Me.backColor_t
+            If Not Me.borderColor_t.Equals(System.Drawing.Color.Empty) Then .BorderColor = Me.borderColor_t
             .BorderStyle = Me.style
 
             Dim service As New CommandService
             .Height = service.Height(Me.height_t, Unit.Point(18))
             .Width = service.Width(Me.width_t, cell.Width)
-            If Me.strRowsNumber > 0 Then .Rows = Me.strRowsNumber
+            If Me.rows_t > 0 Then .Rows = Me.rows_t
 
             .ToolTip = Me.strMemberToolTip
             .Enabled = Me.enabled_t
@@ -277,21 +277,21 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
         Dim dataRow As DataRow
         Try
             If InStr(Me.DataSource.GetType.ToString, "System.Data.DataTable", vbBinaryCompare) > 0 Then
-                myDropDownList.Items.Add(New ListItem(""))
+                upDownBox.Items.Add(New ListItem(""))
                 For Each dataRow In Me.DataSource.Rows
                     selected = New ListItem(CType(dataRow(Me.strDisplayMember), String), CType(dataRow(Me.strValueMember), String))
-                    myDropDownList.Items.Add(selected)
+                    upDownBox.Items.Add(selected)
                 Next dataRow
             Else
                 For Each singleDataItem In Me.DataSource
                     Select Case singleDataItem.GetType.ToString
                         Case "System.String"
                             selected = New ListItem(CType(singleDataItem, String), CType(singleDataItem, String))
-                            myDropDownList.Items.Add(selected)
+                            upDownBox.Items.Add(selected)
                         Case "System.Data.DataRowView"
                             Dim row As DataRowView = CType(singleDataItem, DataRowView)
                             selected = New ListItem(CType(row(Me.strDisplayMember), String), CType(row(Me.strValueMember), String))
-                            myDropDownList.Items.Add(selected)
+                            upDownBox.Items.Add(selected)
                         Case Else
                             Throw New Exception("Invalid DataSource type.")
                     End Select
@@ -299,7 +299,7 @@ Public Class UpDownColumn : Inherits Web.UI.WebControls.DataGridColumn
             End If
             Try
                 item = CType(cell.NamingContainer, DataGridItem)
-                selected = myDropDownList.Items.FindByValue(Convert.ToString(item.DataItem(Me.strDataField)))
+                selected = upDownBox.Items.FindByValue(Convert.ToString(item.DataItem(Me.strDataField)))
             Catch e1 As Exception When TypeOf e1 Is IndexOutOfRangeException OrElse TypeOf e1 Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
             Catch e2 As Exception
