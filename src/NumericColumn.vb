@@ -314,16 +314,16 @@ Public Class NumericColumn
 
     Public Overrides Sub InitializeCell(ByVal cell As TableCell, ByVal columnIndex As Integer, ByVal itemType As ListItemType)
         MyBase.InitializeCell(cell, columnIndex, itemType)
-        Dim X As Object = Nothing
+        Dim dataCell As Object = Nothing
         Select Case itemType
             Case ListItemType.Header
                 cell.Text = HeaderText
 
             Case ListItemType.Item, ListItemType.AlternatingItem, ListItemType.EditItem
-                X = cell
+                dataCell = cell
                 cell.Controls.Add(New NumericBox)
         End Select
-        If Not IsNothing(X) Then AddHandler CType(X, TableCell).DataBinding, AddressOf OnCellDataBinding
+        If Not IsNothing(dataCell) Then AddHandler cell.DataBinding, AddressOf OnCellDataBinding
     End Sub
     Private Sub OnCellDataBinding(ByVal sender As Object, ByVal e As EventArgs)
         Dim cell As TableCell = CType(sender, TableCell)
@@ -337,9 +337,9 @@ Public Class NumericColumn
             If Not C_BorderColor.Equals(Color.Empty) Then .BorderColor = C_BorderColor
             .BorderStyle = C_BorderStyle
 
-            Dim mission As New CommandService
-            .Height = mission.Height(P_Height, Unit.Point(15))
-            .Width = mission.Width(P_Width, Unit.Point(100))
+            Dim service As New CommandService
+            .Height = service.Height(P_Height, Unit.Point(15))
+            .Width = service.Width(P_Width, Unit.Point(100))
             .ToolTip = P_ToolTip
             .Enabled = P_Enabled
             .Visible = P_Visible
@@ -369,10 +369,10 @@ Public Class NumericColumn
             .DecimalLength = _DecimalLength
 
             Try
-                .txtBox.Text = CType(item.DataItem, Object)(_DataField)
-            Catch X As Exception When TypeOf X Is IndexOutOfRangeException OrElse TypeOf X Is ArgumentException
+                .txtBox.Text = item.DataItem(_DataField)
+            Catch ex As Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 Throw New Exception("Specified DataField was not found.")
-            Catch Exception As Exception
+            Catch ex As Exception
                 .txtBox.Text = ""
             End Try
 
@@ -533,23 +533,23 @@ Public Class NumericColumn
                             .Font.Size = Me.Font.Size
                             .MaxLength = Me.MaxLength
 
-                        Catch Exception As Exception
+                        Catch ex As Exception
 
                         End Try
 
                         Dim Default_Value As String = ""
                         Try
-                            Dim ObjDef As Boolean = False
+                            Dim hasDefault As Boolean = False
                             Try
-                                If Not IsNothing(_DefaultValue) Then ObjDef = True
-                            Catch Exception As Exception
+                                If Not IsNothing(_DefaultValue) Then hasDefault = True
+                            Catch ex As Exception
                             End Try
 
                             Dim boxState As TextItem = oa(AuthenticationMode.Windows.ToString())
                             If Not txtBox.Text.Equals(String.Empty) Then
-                                boxState.Text = CStr(txtBox.Text)
+                                boxState.Text = txtBox.Text
                             Else
-                                If ObjDef Then boxState.Text = _DefaultValue.ToString
+                                If hasDefault Then boxState.Text = _DefaultValue.ToString
                             End If
                             boxState.BackColor = Me.BackColor
                             boxState.ForeColor = Me.ForeColor
@@ -558,26 +558,23 @@ Public Class NumericColumn
                             boxState.Height = Me.Width
                             boxState.Visible = True
 
-                            If Not txtBox.Text.Equals(String.Empty) Or ObjDef Then
+                            If Not txtBox.Text.Equals(String.Empty) Or hasDefault Then
                                 Default_Value = boxState.Text
                                 txtBox.Text = Default_Value
                             End If
-                        Catch Exception As Exception
+                        Catch ex As Exception
                         End Try
 
                         Default_Value = HttpUtility.JavaScriptStringEncode(Default_Value)
 
                         Dim NewID As String = Me.UniqueID.Replace(":", "_").Replace("$", "_")
 
-                        Dim UniqueGen As String = "main" & NewID
-                        Dim btnID As String = NewID & "btn"
-                        Dim tdFRMID As String = NewID & "td"
-                        Dim tdID As String = NewID & "_a1"
-                        Dim showCal As String = NewID & "showCal()"
-                        Dim donothing As String = NewID & "donothing()"
-                        Dim overBtn As String = NewID & "getover()"
-                        Dim outBtn As String = NewID & "getout()"
-                        Dim keyup As String = NewID & "keyup()"
+                        Dim mainId As String = "main" & NewID
+                        Dim tdId As String = NewID & "td"
+                        Dim toggleId As String = NewID & "_a1"
+                        Dim doNothingFunction As String = NewID & "donothing()"
+                        Dim overFunction As String = NewID & "getover()"
+                        Dim outFunction As String = NewID & "getout()"
 
                         output.WriteLine("<script>")
                         output.WriteLine("over=0")
@@ -686,19 +683,19 @@ Public Class NumericColumn
                         output.WriteLine("}")
                         output.WriteLine("}")
 
-                        output.WriteLine("function " & donothing)
+                        output.WriteLine("function " & doNothingFunction)
                         output.WriteLine("{")
-                        output.WriteLine("document.all('" & tdFRMID & "').focus()")
-                        output.WriteLine("document.all('" & UniqueGen & "')" & ".style.zIndex=" & CStr(120) & ";")
-                        output.WriteLine("document.all('" & tdID & "').value=1;")
+                        output.WriteLine("document.all('" & tdId & "').focus()")
+                        output.WriteLine("document.all('" & mainId & "')" & ".style.zIndex=" & CStr(120) & ";")
+                        output.WriteLine("document.all('" & toggleId & "').value=1;")
                         output.WriteLine("}")
 
-                        output.WriteLine("function " & overBtn)
+                        output.WriteLine("function " & overFunction)
                         output.WriteLine("{")
                         output.WriteLine("over=1;")
                         output.WriteLine("}")
 
-                        output.WriteLine("function " & outBtn)
+                        output.WriteLine("function " & outFunction)
                         output.WriteLine("{")
                         output.WriteLine("over=0;")
                         output.WriteLine("}")
@@ -708,7 +705,7 @@ Public Class NumericColumn
                         txtBox.RenderControl(output)
                     End With
                 End If
-            Catch Exception As Exception
+            Catch ex As Exception
             End Try
         End Sub
         Friend Structure IntegerItem
