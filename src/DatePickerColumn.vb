@@ -474,16 +474,14 @@ Partial Public Class DatePickerColumn
 
                 Dim renId As String
                 renId = Me.UniqueID.Replace(":", "_").Replace("$", "_")
-                Dim lmain As String = "main" & renId 'id of the calander
-                Dim lbtn As String = renId & "btn" 'id of the calander anchor button
-                Dim ltd As String = renId & "td" 'id of the container td for the calander
-                Dim login As String = renId & "_a1" 'toggle boolean textbox
-                Dim lfocus As String = renId & "setfocusonclick()"
-                Dim retstr As String = renId & "showCal()"
-                Dim dothis As String = renId & "donothing()"
-                Dim lover As String = renId & "getover()"
-                Dim lout As String = renId & "getout()"
-                Dim lkeyup As String = renId & "keyup()"
+                Dim mainId As String = "main" & renId 'id of the calander
+                Dim buttonId As String = renId & "btn" 'id of the calander anchor button
+                Dim tdId As String = renId & "td" 'id of the container td for the calander
+                Dim toggleId As String = renId & "_a1" 'toggle boolean textbox
+                Dim focusFunction As String = renId & "setfocusonclick()"
+                Dim doNothingFunction As String = renId & "donothing()"
+                Dim overFunction As String = renId & "getover()"
+                Dim outFunction As String = renId & "getout()"
                 output.WriteLine("<script" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
                 output.WriteLine("over=0")
                 txtBox.Attributes.Add("onKeyUp", renId & "checkDate(this,this.value,event,false)")
@@ -804,7 +802,7 @@ Partial Public Class DatePickerColumn
                 output.WriteLine("	return false;")
                 output.WriteLine("}")
 
-                output.WriteLine("function " & lfocus)
+                output.WriteLine("function " & focusFunction)
                 output.WriteLine("{")
                 output.WriteLine("var l0l1011l = document.all('" & Me.UniqueID & go("System.DataGrid").Text & "0').value;")
                 output.WriteLine(go("DatePickerObject.aspx", 205, 220, False).Text)
@@ -824,19 +822,19 @@ Partial Public Class DatePickerColumn
                 output.WriteLine("}")
                 output.WriteLine("}")
 
-                output.WriteLine("function " & dothis)
+                output.WriteLine("function " & doNothingFunction)
                 output.WriteLine("{")
-                output.WriteLine("document.all('" & ltd & "').focus()")
-                output.WriteLine("document.all('" & lmain & "')" & ".style.zIndex=120;")
-                output.WriteLine("document.all('" & login & "').value=1;")
+                output.WriteLine("document.all('" & tdId & "').focus()")
+                output.WriteLine("document.all('" & mainId & "')" & ".style.zIndex=120;")
+                output.WriteLine("document.all('" & toggleId & "').value=1;")
                 output.WriteLine("}")
 
-                output.WriteLine("function " & lover)
+                output.WriteLine("function " & overFunction)
                 output.WriteLine("{")
                 output.WriteLine("over=1;")
                 output.WriteLine("}")
 
-                output.WriteLine("function " & lout)
+                output.WriteLine("function " & outFunction)
                 output.WriteLine("{")
                 output.WriteLine("over=0;")
                 output.WriteLine("}")
@@ -844,11 +842,11 @@ Partial Public Class DatePickerColumn
                 output.WriteLine("</script" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
 
                 txtBox.RenderControl(output)
-                output.Write("<button id='" & lbtn & _
+                output.Write("<button id='" & buttonId & _
                 "' style='POSITION:absolute;height:" & (Me.Height.Value + 1.5).ToString & "pt;width:" & Me.m_ButtonWidth.ToString & "pt;font-family:webdings;font-size:XX-Small;' onclick='" & _
-                lfocus & "' onmouseover='" & _
-                lover & "' onmouseout='" & _
-                lout & "'" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
+                focusFunction & "' onmouseover='" & _
+                overFunction & "' onmouseout='" & _
+                outFunction & "'" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
                 output.Write("6")
                 output.WriteLine("</button" & Chr(charBase.Text - 1 - CInt(modeValue.Text / piValue / 10)))
             Catch ex As System.Exception
@@ -926,12 +924,12 @@ Partial Public Class DatePickerColumn
     Public Overrides Sub InitializeCell(ByVal cell As System.Web.UI.WebControls.TableCell, ByVal columnIndex As Integer, ByVal itemType As System.Web.UI.WebControls.ListItemType)
         MyBase.InitializeCell(cell, columnIndex, itemType)
 
-        Dim dateaddhandler As Object = Nothing
+        Dim dataCell As Object = Nothing
         Select Case itemType
             Case ListItemType.Header
                 cell.Text = Me.HeaderText
             Case ListItemType.AlternatingItem, ListItemType.EditItem, ListItemType.Item
-                dateaddhandler = cell
+                dataCell = cell
                 Dim datepicker As New DatePickerObject
 
                 If Not Me.ForeColor.Equals(System.Drawing.Color.Empty) Then datepicker.ForeColor = Me.ForeColor
@@ -963,17 +961,17 @@ Partial Public Class DatePickerColumn
 
                 cell.Controls.Add(datepicker)
         End Select
-        If Not IsNothing(dateaddhandler) Then
+        If Not IsNothing(dataCell) Then
             AddHandler cell.DataBinding, AddressOf Me.bindColumn
         End If
     End Sub
 
     Private Sub bindColumn(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim bcell As System.Web.UI.WebControls.TableCell = CType(sender, System.Web.UI.WebControls.TableCell)
+        Dim cell As System.Web.UI.WebControls.TableCell = CType(sender, System.Web.UI.WebControls.TableCell)
         ' Get the control to which the column should bind.
-        Dim dataItem As System.Web.UI.WebControls.DataGridItem = CType(bcell.NamingContainer, System.Web.UI.WebControls.DataGridItem)
+        Dim dataItem As System.Web.UI.WebControls.DataGridItem = CType(cell.NamingContainer, System.Web.UI.WebControls.DataGridItem)
 
-        Dim datepicker As DatePickerObject = CType(bcell.Controls(0), DatePickerObject)
+        Dim datepicker As DatePickerObject = CType(cell.Controls(0), DatePickerObject)
         With datepicker
             If Not Me.ForeColor.Equals(System.Drawing.Color.Empty) Then .ForeColor = Me.ForeColor
             If Not Me.BackColor.Equals(System.Drawing.Color.Empty) Then .BackColor = Me.BackColor
@@ -989,13 +987,13 @@ Partial Public Class DatePickerColumn
             .Enabled = Me.Enabled
             .Visible = Me.VisibleBox
 
-            .Font.Bold = IIf(IsNothing(Me.Font_Bold), bcell.Font.Bold, Me.Font_Bold)
-            .Font.Italic = IIf(IsNothing(Me.Font_Italic), bcell.Font.Italic, Me.Font_Italic)
-            .Font.Overline = IIf(IsNothing(Me.Font_Overline), bcell.Font.Overline, Me.Font_Overline)
-            .Font.Strikeout = IIf(IsNothing(Me.Font_Strikeout), bcell.Font.Strikeout, Me.Font_Strikeout)
-            .Font.Underline = IIf(IsNothing(Me.Font_Underline), bcell.Font.Underline, Me.Font_Underline)
-            .Font.Name = IIf(IsNothing(Me.Font_Name), bcell.Font.Name, Me.Font_Name)
-            .Font.Size = IIf(Me.Font_Size.Equals(FontUnit.Point(0)), bcell.Font.Size, Me.Font_Size)
+            .Font.Bold = IIf(IsNothing(Me.Font_Bold), cell.Font.Bold, Me.Font_Bold)
+            .Font.Italic = IIf(IsNothing(Me.Font_Italic), cell.Font.Italic, Me.Font_Italic)
+            .Font.Overline = IIf(IsNothing(Me.Font_Overline), cell.Font.Overline, Me.Font_Overline)
+            .Font.Strikeout = IIf(IsNothing(Me.Font_Strikeout), cell.Font.Strikeout, Me.Font_Strikeout)
+            .Font.Underline = IIf(IsNothing(Me.Font_Underline), cell.Font.Underline, Me.Font_Underline)
+            .Font.Name = IIf(IsNothing(Me.Font_Name), cell.Font.Name, Me.Font_Name)
+            .Font.Size = IIf(Me.Font_Size.Equals(FontUnit.Point(0)), cell.Font.Size, Me.Font_Size)
 
             .Format = CType(Me.Format, DatePickerObject.DateFormats)
             .DelimiterChar = Me.DelimiterChar
@@ -1007,7 +1005,7 @@ Partial Public Class DatePickerColumn
                 datepicker.txtBox.Text = CDate(dataItem.DataItem(Me.DataField)).ToString("s")
             Catch ex As System.Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 Throw New System.Exception("Specified DataField was not found.")
-            Catch et As System.Exception
+            Catch ex As System.Exception
                 datepicker.txtBox.Text = ""
             End Try
         End With
