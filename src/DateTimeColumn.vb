@@ -45,8 +45,7 @@ Public Class DateTimeColumn
     'Properties for a box
     Property DataField() As String
         Get
-            Dim result As String = bbtDataField
-            Return result
+            Return bbtDataField
         End Get
         Set(ByVal Value As String)
             bbtDataField = Value
@@ -55,8 +54,7 @@ Public Class DateTimeColumn
 
     Property Format() As DateTimeFormats
         Get
-            Dim result As DateTimeFormats = bbtFormat
-            Return result
+            Return bbtFormat
         End Get
         Set(ByVal Value As DateTimeFormats)
             bbtFormat = Value
@@ -65,8 +63,7 @@ Public Class DateTimeColumn
 
     Property DelimiterChar() As String
         Get
-            Dim result As String = bbtDelimiterChar
-            Return result
+            Return bbtDelimiterChar
         End Get
         Set(ByVal Value As String)
             bbtDelimiterChar = Value
@@ -75,8 +72,7 @@ Public Class DateTimeColumn
 
     Property DefaultValue() As Object
         Get
-            Dim result As Object = bbtDefaultValue
-            Return result
+            Return bbtDefaultValue
         End Get
         Set(ByVal Value As Object)
             bbtDefaultValue = Value
@@ -85,8 +81,7 @@ Public Class DateTimeColumn
 
     Property ForeColor() As Color
         Get
-            Dim result As Color = bfaceForeColor
-            Return result
+            Return bfaceForeColor
         End Get
         Set(ByVal Value As Color)
             bfaceForeColor = Value
@@ -95,8 +90,7 @@ Public Class DateTimeColumn
 
     Property BackColor() As Color
         Get
-            Dim result As Color = bbackColor
-            Return result
+            Return bbackColor
         End Get
         Set(ByVal Value As Color)
             bbackColor = Value
@@ -105,8 +99,7 @@ Public Class DateTimeColumn
 
     Property BorderColor() As Color
         Get
-            Dim result As Color = bborderColor
-            Return result
+            Return bborderColor
         End Get
         Set(ByVal Value As Color)
             bborderColor = Value
@@ -115,8 +108,7 @@ Public Class DateTimeColumn
 
     Property BorderStyle() As BorderStyle
         Get
-            Dim result As BorderStyle = bborderStyle
-            Return result
+            Return bborderStyle
         End Get
         Set(ByVal Value As BorderStyle)
             bborderStyle = Value
@@ -125,8 +117,7 @@ Public Class DateTimeColumn
 
     Property Height() As Unit
         Get
-            Dim result As Unit = bHeight
-            Return result
+            Return bHeight
         End Get
         Set(ByVal Value As Unit)
             bHeight = Value
@@ -135,8 +126,7 @@ Public Class DateTimeColumn
 
     Property MaxLength() As Int32
         Get
-            Dim result As Int32 = bMaxLength
-            Return result
+            Return bMaxLength
         End Get
         Set(ByVal Value As Int32)
             bMaxLength = Value
@@ -145,8 +135,7 @@ Public Class DateTimeColumn
 
     Property Rows() As Int32
         Get
-            Dim result As Int32 = bRows
-            Return result
+            Return bRows
         End Get
         Set(ByVal Value As Int32)
             bRows = Value
@@ -155,8 +144,7 @@ Public Class DateTimeColumn
 
     Property TextMode() As TextBoxMode
         Get
-            Dim result As TextBoxMode = bTextMode
-            Return result
+            Return bTextMode
         End Get
         Set(ByVal Value As TextBoxMode)
             bTextMode = Value
@@ -165,8 +153,7 @@ Public Class DateTimeColumn
 
     Property ToolTip() As String
         Get
-            Dim result As String = bToolTip
-            Return result
+            Return bToolTip
         End Get
         Set(ByVal Value As String)
             bToolTip = Value
@@ -175,8 +162,7 @@ Public Class DateTimeColumn
 
     Property Width() As Unit
         Get
-            Dim result As Unit = bWidth
-            Return result
+            Return bWidth
         End Get
         Set(ByVal Value As Unit)
             bWidth = Value
@@ -185,8 +171,7 @@ Public Class DateTimeColumn
 
     Property Enabled() As Boolean
         Get
-            Dim result As Boolean = bEnabled
-            Return result
+            Return bEnabled
         End Get
         Set(ByVal Value As Boolean)
             bEnabled = Value
@@ -195,8 +180,7 @@ Public Class DateTimeColumn
 
     Property ReadOnlyBox() As Boolean
         Get
-            Dim result As Boolean = bReadOnlyBox
-            Return result
+            Return bReadOnlyBox
         End Get
         Set(ByVal Value As Boolean)
             bReadOnlyBox = Value
@@ -205,8 +189,7 @@ Public Class DateTimeColumn
 
     Property VisibleBox() As Boolean
         Get
-            Dim result As Boolean = bVisible
-            Return result
+            Return bVisible
         End Get
         Set(ByVal Value As Boolean)
             bVisible = Value
@@ -215,8 +198,7 @@ Public Class DateTimeColumn
 
     Property Wrap() As Boolean
         Get
-            Dim result As Boolean = bWrap
-            Return result
+            Return bWrap
         End Get
         Set(ByVal Value As Boolean)
             bWrap = Value
@@ -225,8 +207,7 @@ Public Class DateTimeColumn
 
     Property Font_Bold() As Boolean
         Get
-            Dim result As Boolean = bbFont_Bold
-            Return result
+            Return bbFont_Bold
         End Get
         Set(ByVal Value As Boolean)
             bbFont_Bold = Value
@@ -235,8 +216,7 @@ Public Class DateTimeColumn
 
     Property Font_Italic() As Boolean
         Get
-            Dim result As Boolean = bbFont_Italic
-            Return result
+            Return bbFont_Italic
         End Get
         Set(ByVal Value As Boolean)
             bbFont_Italic = Value
@@ -245,8 +225,7 @@ Public Class DateTimeColumn
 
     Property Font_Overline() As Boolean
         Get
-            Dim result As Boolean = bbFont_Overline
-            Return result
+            Return bbFont_Overline
         End Get
         Set(ByVal Value As Boolean)
             bbFont_Overline = Value
@@ -255,8 +234,7 @@ Public Class DateTimeColumn
 
     Property Font_Strikeout() As Boolean
         Get
-            Dim result As Boolean = bbFont_Strikeout
-            Return result
+            Return bbFont_Strikeout
         End Get
         Set(ByVal Value As Boolean)
             bbFont_Strikeout = Value
@@ -265,8 +243,7 @@ Public Class DateTimeColumn
 
     Property Font_Underline() As Boolean
         Get
-            Dim result As Boolean = bbFont_Underline
-            Return result
+            Return bbFont_Underline
         End Get
         Set(ByVal Value As Boolean)
             bbFont_Underline = Value
@@ -275,8 +252,7 @@ Public Class DateTimeColumn
 
     Property Font_Name() As String
         Get
-            Dim result As String = bbFont_Name
-            Return result
+            Return bbFont_Name
         End Get
         Set(ByVal Value As String)
             bbFont_Name = Value
@@ -285,8 +261,7 @@ Public Class DateTimeColumn
 
     Property Font_Size() As FontUnit
         Get
-            Dim result As FontUnit = bbFont_Size
-            Return result
+            Return bbFont_Size
         End Get
         Set(ByVal Value As FontUnit)
             bbFont_Size = Value
@@ -295,8 +270,7 @@ Public Class DateTimeColumn
 
     Property IndicatorWidth() As Int32
         Get
-            Dim result As Int32 = bIndicatorWidth
-            Return result
+            Return bIndicatorWidth
         End Get
         Set(ByVal Value As Int32)
             bIndicatorWidth = Value
@@ -305,8 +279,7 @@ Public Class DateTimeColumn
 
     Property yearGreaterThanPresentYear() As Int32
         Get
-            Dim result As Int32 = byearGreaterThanPresentYear
-            Return result
+            Return byearGreaterThanPresentYear
         End Get
         Set(ByVal Value As Int32)
             byearGreaterThanPresentYear = Value
@@ -315,8 +288,7 @@ Public Class DateTimeColumn
 
     Property ErrMessageVisible() As Boolean
         Get
-            Dim result As Boolean = berrMessageVisible
-            Return result
+            Return berrMessageVisible
         End Get
         Set(ByVal Value As Boolean)
             berrMessageVisible = Value
@@ -325,8 +297,7 @@ Public Class DateTimeColumn
 
     Property ErrMessage() As String
         Get
-            Dim result As String = ErrMsg
-            Return result
+            Return ErrMsg
         End Get
         Set(ByVal Value As String)
             ErrMsg = Value
@@ -340,22 +311,22 @@ Public Class DateTimeColumn
     Public Overrides Sub InitializeCell(ByVal cell As System.Web.UI.WebControls.TableCell, ByVal columnIndex As Integer, ByVal itemType As System.Web.UI.WebControls.ListItemType)
 
         MyBase.InitializeCell(cell, columnIndex, itemType)
-        Dim oCell As Object = Nothing
+        Dim dataCell As Object = Nothing
 
         Select Case itemType
             Case ListItemType.Header
                 cell.Text = HeaderText
 
             Case ListItemType.Item, ListItemType.AlternatingItem, ListItemType.EditItem
-                oCell = cell
-                Dim lists As ListBox
+                dataCell = cell
+                Dim amPmList As ListBox
                 Dim oDateBox As New DateBox
                 cell.Controls.Add(oDateBox)
-                lists = New ListBox
-                cell.Controls.Add(lists)
+                amPmList = New ListBox
+                cell.Controls.Add(amPmList)
         End Select
 
-        If Not IsNothing(oCell) Then
+        If Not IsNothing(dataCell) Then
             AddHandler cell.DataBinding, AddressOf Me.Cell_DataBinding
         End If
 
@@ -365,18 +336,18 @@ Public Class DateTimeColumn
 
         Dim cell As System.Web.UI.WebControls.TableCell = CType(sender, WebControls.TableCell)
         Dim container As System.Web.UI.WebControls.DataGridItem = CType(cell.NamingContainer, WebControls.DataGridItem)
-        Dim lists As ListBox
+        Dim amPmList As ListBox
         Dim oDateBox As DateBox = CType(cell.Controls(0), DateBox)
-        lists = CType(cell.Controls(1), ListBox)
+        amPmList = CType(cell.Controls(1), ListBox)
 
         If ((bbtFormat = DateTimeFormats.HHMM12) Or (bbtFormat = DateTimeFormats.HHMMSS12)) Then
-            With lists
+            With amPmList
                 .Items.Add("AM")
                 .Items.Add("PM")
-                Dim cmdutility As New CommandService
-                .Height = cmdutility.Height(bHeight, Unit.Point(15))
+                Dim service As New CommandService
+                .Height = service.Height(bHeight, Unit.Point(15))
 
-                .Width = cmdutility.Width(Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)), Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)))
+                .Width = service.Width(Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)), Unit.Point(IIf(bIndicatorWidth < 15, 15, bIndicatorWidth)))
                 If Not (bfaceForeColor.Equals(Color.Empty)) Then .ForeColor = bfaceForeColor
                 If Not (bbackColor.Equals(Color.Empty)) Then .BackColor = bbackColor
                 If Not (bborderColor.Equals(Color.Empty)) Then .BorderColor = bborderColor
@@ -391,7 +362,7 @@ Public Class DateTimeColumn
                 .Font.Size = IIf(bbFont_Size.Equals(FontUnit.Point(0)), cell.Font.Size, bbFont_Size)
             End With
         Else
-            lists.Visible = False
+            amPmList.Visible = False
         End If
 
         With oDateBox
@@ -399,9 +370,9 @@ Public Class DateTimeColumn
             If Not (bbackColor.Equals(Color.Empty)) Then .BackColor = bbackColor
             If Not (bborderColor.Equals(Color.Empty)) Then .BorderColor = bborderColor
             .BorderStyle = bborderStyle
-            Dim cmd As New CommandService
-            .Height = cmd.Height(bHeight, Unit.Point(15))
-            .Width = cmd.Width(bWidth, Unit.Point(100))
+            Dim service As New CommandService
+            .Height = service.Height(bHeight, Unit.Point(15))
+            .Width = service.Width(bWidth, Unit.Point(100))
             .ToolTip = bToolTip
             .Enabled = bEnabled
             .Visible = bVisible
@@ -425,15 +396,15 @@ Public Class DateTimeColumn
 
                 .txtBox.Text = CDate(container.DataItem(bbtDataField)).ToString("s")
                 If ((bbtFormat = DateTimeFormats.HHMM12) Or (bbtFormat = DateTimeFormats.HHMMSS12)) Then
-                    lists.SelectedIndex = IIf(Convert.ToDateTime(.txtBox.Text).Hour >= 12, 1, 0)
+                    amPmList.SelectedIndex = IIf(Convert.ToDateTime(.txtBox.Text).Hour >= 12, 1, 0)
                 End If
 
-            Catch dbIndexError As System.Exception When TypeOf dbIndexError Is IndexOutOfRangeException OrElse TypeOf dbIndexError Is ArgumentException
+            Catch ex As System.Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is ArgumentException
                 ' Specified DataField was not found.
                 Throw New Exception("Specified DataField was not found.")
 
 
-            Catch bbError As Exception
+            Catch ex As Exception
                 ' The value could not be read, leave the box empty.
                 .txtBox.Text = ""
             End Try
@@ -465,8 +436,7 @@ Public Class DateTimeColumn
 
         Public Property Format() As DateTimeFormats
             Get
-                Dim result As DateTimeFormats = bbformat
-                Return result
+                Return bbformat
             End Get
             Set(ByVal Value As DateTimeFormats)
                 bbformat = Value
@@ -475,8 +445,7 @@ Public Class DateTimeColumn
 
         Public Property DelimiterChar() As String
             Get
-                Dim result As String = bbDelimiterChar
-                Return result
+                Return bbDelimiterChar
             End Get
             Set(ByVal Value As String)
                 bbDelimiterChar = Value
@@ -485,8 +454,7 @@ Public Class DateTimeColumn
 
         Public Property DefaultValue() As Object
             Get
-                Dim result As Object = bbDefaultValue
-                Return result
+                Return bbDefaultValue
             End Get
             Set(ByVal Value As Object)
                 bbDefaultValue = Value
@@ -495,8 +463,7 @@ Public Class DateTimeColumn
 
         Public Property IndicatorWidth() As Int32
             Get
-                Dim result As Int32 = binIndicatorWidth
-                Return result
+                Return binIndicatorWidth
             End Get
             Set(ByVal Value As Int32)
                 binIndicatorWidth = Value
@@ -505,8 +472,7 @@ Public Class DateTimeColumn
 
         Public Property yearGreaterThanPresentYear() As Int32
             Get
-                Dim result As Int32 = binYearGreaterThanPresentYear
-                Return result
+                Return binYearGreaterThanPresentYear
             End Get
             Set(ByVal Value As Int32)
                 binYearGreaterThanPresentYear = Value
@@ -515,8 +481,7 @@ Public Class DateTimeColumn
 
         Public Property ErrMessageVisible() As Boolean
             Get
-                Dim result As Boolean = bberrMessageVisible
-                Return result
+                Return bberrMessageVisible
             End Get
             Set(ByVal Value As Boolean)
                 bberrMessageVisible = Value
@@ -525,8 +490,7 @@ Public Class DateTimeColumn
 
         Public Property ErrMessage() As String
             Get
-                Dim result As String = ErrMsg
-                Return result
+                Return ErrMsg
             End Get
             Set(ByVal Value As String)
                 ErrMsg = Value
@@ -575,7 +539,7 @@ Public Class DateTimeColumn
                             .Font.Size = Font.Size
 
                         End With
-                    Catch bbErr As Exception
+                    Catch ex As Exception
 
                     End Try
 
@@ -630,22 +594,19 @@ Public Class DateTimeColumn
                             End Select
                             txtBox.Text = strDateConcate
                         End If
-                    Catch bbErr As Exception
+                    Catch ex As Exception
 
                     End Try
 
                     'Control Name changed to fix IIS5 error
                     Dim strUniqID As String = Me.UniqueID.Replace(":", "_").Replace("$", "_")
 
-                    Dim strMainName As String = "main" + strUniqID
-                    Dim bText As String = strUniqID + "btn"
-                    Dim bTd As String = strUniqID + "td"
-                    Dim bA1 As String = strUniqID + "_a1"
-                    Dim bCal As String = strUniqID + "showCal()"
-                    Dim bDo As String = strUniqID + "donothing()"
-                    Dim bOver As String = strUniqID + "getover()"
-                    Dim bOut As String = strUniqID + "getout()"
-                    Dim bkeyup As String = strUniqID + "keyup()"
+                    Dim mainId As String = "main" + strUniqID
+                    Dim tdId As String = strUniqID + "td"
+                    Dim toggleId As String = strUniqID + "_a1"
+                    Dim doNothingFunction As String = strUniqID + "donothing()"
+                    Dim overFunction As String = strUniqID + "getover()"
+                    Dim outFunction As String = strUniqID + "getout()"
 
 
                     'write javascript
@@ -1219,19 +1180,19 @@ Public Class DateTimeColumn
                         output.WriteLine("	return false;")
                         output.WriteLine("}")
                     End If
-                    output.WriteLine("function " + bDo)
+                    output.WriteLine("function " + doNothingFunction)
                     output.WriteLine("{")
-                    output.WriteLine("document.all('" + bTd + "').focus()")
-                    output.WriteLine("document.all('" & strMainName & "')" & ".style.zIndex=120;")
-                    output.WriteLine("document.all('" + bA1 + "').value=1;")
+                    output.WriteLine("document.all('" + tdId + "').focus()")
+                    output.WriteLine("document.all('" & mainId & "')" & ".style.zIndex=120;")
+                    output.WriteLine("document.all('" + toggleId + "').value=1;")
                     output.WriteLine("}")
 
-                    output.WriteLine("function " + bOver)
+                    output.WriteLine("function " + overFunction)
                     output.WriteLine("{")
                     output.WriteLine("over=1;")
                     output.WriteLine("}")
 
-                    output.WriteLine("function " + bOut)
+                    output.WriteLine("function " + outFunction)
                     output.WriteLine("{")
                     output.WriteLine("over=0;")
                     output.WriteLine("}")
@@ -1240,7 +1201,7 @@ Public Class DateTimeColumn
 
                     txtBox.RenderControl(output)
                 End If
-            Catch bbrr As Exception
+            Catch ex As Exception
 
             End Try
         End Sub
