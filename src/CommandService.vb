@@ -25,7 +25,7 @@ Friend Class CommandService
     ''' The UniqueID of the command row's first cell, as DeleteRow reads it.
     ''' </summary>
     Public Function ReturnText(ByVal SourceTable As System.Data.DataTable, ByVal e As DataGridCommandEventArgs) As String
-        Return CType(e.Item.Cells(0), TableCell).UniqueID.ToString
+        Return e.Item.Cells(0).UniqueID
     End Function
 
 End Class

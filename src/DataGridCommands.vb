@@ -32,18 +32,18 @@ Partial Public Class DataGridCommands
     Public Sub DeleteRow(ByVal SourceTable As System.Data.DataTable, ByVal e As DataGridCommandEventArgs)
 
         Try
-            Dim ME7 As New MyString2(CType(e.Item.Cells(0), TableCell).UniqueID.ToString)
-            If InStr(ME7.Text, DatePickerInit("System.DataGrid").Text) > 0 Then
-                ME7.Text = Mid(ME7.Text, InStr(ME7.Text, DatePickerInit("System.Data.DataSet").Text) + 5)
+            Dim cellId As New MyString2(e.Item.Cells(0).UniqueID)
+            If InStr(cellId.Text, DatePickerInit("System.DataGrid").Text) > 0 Then
+                cellId.Text = Mid(cellId.Text, InStr(cellId.Text, DatePickerInit("System.Data.DataSet").Text) + 5)
                 ' The row index is the number cut from the cell's UniqueID minus 2; a result that
                 ' is not a valid row index throws and is swallowed.
-                Dim ME8 As New MyFunctions_Int(CInt(Mid(ME7.Text, 1, InStr(ME7.Text, DatePickerInit("System.Data.DataTable").Text) - 1)) - 2)
-                SourceTable.Rows(ME8.Text).Delete()
+                Dim rowIndex As New MyFunctions_Int(CInt(Mid(cellId.Text, 1, InStr(cellId.Text, DatePickerInit("System.Data.DataTable").Text) - 1)) - 2)
+                SourceTable.Rows(rowIndex.Text).Delete()
                 ' AcceptChanges removes the deleted row from Rows at once, so later row indexes
                 ' shift down by one and stay in step with the rebuilt grid.
                 SourceTable.AcceptChanges()
             End If
-        Catch MyException As Exception
+        Catch ex As Exception
         End Try
 
     End Sub
@@ -79,7 +79,7 @@ Partial Public Class DataGridCommands
 
             DownloadString = ME7
 
-        Catch MyException As Exception
+        Catch ex As Exception
 
             Dim ME7 As New MyString2("")
             ME7.BackColor = cu.BackColor
@@ -166,7 +166,7 @@ Partial Public Class DataGridCommands
             Dim s As New StringReader(XMLReaderPart)
             ME21.ReadXml(s)
 
-        Catch MyException As Exception
+        Catch ex As Exception
 
         End Try
 
@@ -179,54 +179,54 @@ Partial Public Class DataGridCommands
 #Region "Methods. Calendar, Messages, and ..."
 
     Public Function DatePickerDateChanged(ByVal SelectedDate As Date) As String
-        Dim s As String
+        Dim script As String
         Try
             ' Month and day are padded to two digits and the year is not. For 5 March 2024 the
             ' parts are "03", "05" and "2024".
-            s = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10)) & _
+            script = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10)) & _
                 "window.returnValue = '" & SelectedDate.Month.ToString.PadLeft(2, "0"c) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & _
                 SelectedDate.Day.ToString.PadLeft(2, "0"c) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & _
                 SelectedDate.Year.ToString & "'; window.close();" & Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
-        Catch MyException As Exception
+        Catch ex As Exception
         End Try
         ' If building the script fails, Nothing is returned.
-        Return s
+        Return script
     End Function
 
     Public Function ReturnedValue(ByVal ValueMemberValue As Object, Optional ByVal DisplayMemberValue As Object = Nothing) As String
-        Dim ME7 As String
+        Dim script As String
         Try
-            ME7 = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & _
+            script = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & _
                 "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
 
             ' Without a display value, the value is sent twice, so the client always gets a
             ' two-element array.
             If IsNothing(DisplayMemberValue) Then
-                ME7 = ME7 & "var RetArgs = new Array('" & JsStringEncode(ValueMemberValue.ToString()) & "', '" & JsStringEncode(ValueMemberValue.ToString()) & "');"
+                script = script & "var RetArgs = new Array('" & JsStringEncode(ValueMemberValue.ToString()) & "', '" & JsStringEncode(ValueMemberValue.ToString()) & "');"
             Else
-                ME7 = ME7 & "var RetArgs = new Array('" & JsStringEncode(ValueMemberValue.ToString()) & "', '" & JsStringEncode(DisplayMemberValue.ToString()) & "');"
+                script = script & "var RetArgs = new Array('" & JsStringEncode(ValueMemberValue.ToString()) & "', '" & JsStringEncode(DisplayMemberValue.ToString()) & "');"
             End If
 
-            ME7 = ME7 & "window.returnValue = RetArgs; window.close();" & Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
+            script = script & "window.returnValue = RetArgs; window.close();" & Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
 
-        Catch MyException As Exception
+        Catch ex As Exception
         End Try
 
-        Return ME7
+        Return script
     End Function
 
     Public Sub MessageBox(ByVal ThisPage As System.Web.UI.Page, Optional ByVal Message As String = "")
-        Dim ME17 As String
+        Dim script As String
         Try
             ' Double quotes become two single quotes before encoding.
-            ME17 = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & _
+            script = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & _
             "script language='JavaScript'" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10)) & _
             "alert(""" & JsStringEncode(Replace(Message, Chr(34), "''")) & """);" & Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & _
             Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & "script" & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
             ' The key "wnd" is fixed. A second MessageBox call in the same request uses the same
             ' key, so its block is not added.
-            ThisPage.RegisterClientScriptBlock("wnd", ME17)
-        Catch MyException As Exception
+            ThisPage.RegisterClientScriptBlock("wnd", script)
+        Catch ex As Exception
         End Try
     End Sub
 
