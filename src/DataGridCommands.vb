@@ -59,36 +59,36 @@ Partial Public Class DataGridCommands
         Try
             If sURL = "" Then sURL = cy.Text
 
-            Dim ReadStream As New System.Net.WebClient
-            Dim ResponseStream As Stream = ReadStream.OpenRead(sURL)
+            Dim client As New System.Net.WebClient
+            Dim ResponseStream As Stream = client.OpenRead(sURL)
             Dim sReader As New StreamReader(ResponseStream)
 
-            Dim ME7 As New MyString2(sReader.ReadToEnd)
+            Dim result As New MyString2(sReader.ReadToEnd)
             ' MyDataSet2 ignores its constructor argument, so the colors and size copied from it
             ' are always the structure defaults.
-            Dim ME8 As New MyDataSet2(sURL)
-            ME7.BackColor = ME8.BackColor
-            ME7.ForeColor = ME8.ForeColor
-            ME7.Enabled = True
-            ME7.Width = ME8.Width
-            ME7.Height = ME8.Height
-            ME7.Visible = True
+            Dim styleSource As New MyDataSet2(sURL)
+            result.BackColor = styleSource.BackColor
+            result.ForeColor = styleSource.ForeColor
+            result.Enabled = True
+            result.Width = styleSource.Width
+            result.Height = styleSource.Height
+            result.Visible = True
 
             ResponseStream.Close()
             sReader.Close()
 
-            DownloadString = ME7
+            DownloadString = result
 
         Catch ex As Exception
 
-            Dim ME7 As New MyString2("")
-            ME7.BackColor = cu.BackColor
-            ME7.ForeColor = cu.ForeColor
-            ME7.Enabled = True
-            ME7.Width = cu.Width
-            ME7.Height = cu.Height
-            ME7.Visible = True
-            DownloadString = ME7
+            Dim result As New MyString2("")
+            result.BackColor = cu.BackColor
+            result.ForeColor = cu.ForeColor
+            result.Enabled = True
+            result.Width = cu.Width
+            result.Height = cu.Height
+            result.Visible = True
+            DownloadString = result
 
         End Try
 
@@ -119,58 +119,58 @@ Partial Public Class DataGridCommands
     ''' Any failure, including markup that ReadXml cannot parse, returns an empty DataSet.
     ''' </summary>
     Private Function XMLDS() As DataSet
-        Dim ME21 As New DataSet
+        Dim result As New DataSet
 
         Try
-            Dim XMLReader As MyString2 = DownloadString()
-            Dim XMLReaderPart As String
+            Dim page As MyString2 = DownloadString()
+            Dim markup As String
 
-            Dim StartIndex As Integer = InStr(UCase(XMLReader.Text), Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & UCase("asp:DataGrid "))
+            Dim StartIndex As Integer = InStr(UCase(page.Text), Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & UCase("asp:DataGrid "))
             If StartIndex > 0 Then
 
-                StartIndex = StartIndex + InStr(Mid(UCase(XMLReader.Text), StartIndex), _
+                StartIndex = StartIndex + InStr(Mid(UCase(page.Text), StartIndex), _
                                                 Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & DatePickerInit("System.Data.DataView", False).Text) - 1
-                Dim EndIndex As Integer = InStr(Mid(UCase(XMLReader.Text), StartIndex), _
+                Dim EndIndex As Integer = InStr(Mid(UCase(page.Text), StartIndex), _
                                                 Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & DatePickerInit(cr, False).Text)
                 ' Colons are removed so prefixed tags become plain element names that ReadXml
                 ' accepts. The text is also upper-cased, so element names in the DataSet are upper
                 ' case.
-                XMLReader.Text = UCase(Replace(Mid(XMLReader.Text, StartIndex, EndIndex + 10), ":", ""))
+                page.Text = UCase(Replace(Mid(page.Text, StartIndex, EndIndex + 10), ":", ""))
 
                 StartIndex = 0
                 While (True)
 
-                    EndIndex = InStr(XMLReader.Text, Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())))
+                    EndIndex = InStr(page.Text, Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())))
                     If EndIndex = 0 Then Exit While
 
-                    XMLReaderPart += Mid(XMLReader.Text, 1, EndIndex)
+                    markup += Mid(page.Text, 1, EndIndex)
 
-                    If Mid(XMLReader.Text, EndIndex, 9) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & DatePickerInit("System.Data.DataTable", False).Text Then
-                        XMLReaderPart += Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & DatePickerInit(cr, False).Text & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
+                    If Mid(page.Text, EndIndex, 9) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & DatePickerInit("System.Data.DataTable", False).Text Then
+                        markup += Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2) & DatePickerInit(cr, False).Text & Chr(co.Text - 1 - CInt(cx.Text / cw / 10))
                     Else
                         ' StartIndex goes down by one where the two-character check matches and up
                         ' by one on every pass. A suffix of "_" and the counter is added only when
                         ' it is not zero.
-                        StartIndex = StartIndex - IIf(Mid(XMLReader.Text, EndIndex, 2) = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), 1, 0)
-                        XMLReaderPart += IIf(StartIndex = 0, "", IIf(Mid(XMLReader.Text, EndIndex, 2) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), "") + "_" + CStr(StartIndex))
+                        StartIndex = StartIndex - IIf(Mid(page.Text, EndIndex, 2) = Chr(CC3(System.Web.Configuration.AuthenticationMode.Windows.ToString).Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), 1, 0)
+                        markup += IIf(StartIndex = 0, "", IIf(Mid(page.Text, EndIndex, 2) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), "") + "_" + CStr(StartIndex))
                     End If
 
                     ' The text advances past the marker by 2 characters for a two-character match
                     ' and by 1 otherwise, so every pass shortens the text and the loop ends.
-                    XMLReader.Text = Mid(XMLReader.Text, EndIndex + IIf(Mid(XMLReader.Text, EndIndex, 2) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), 2, 1))
+                    page.Text = Mid(page.Text, EndIndex + IIf(Mid(page.Text, EndIndex, 2) = Chr(cz.Text * CInt(cx.Text / cw / 10) * Year(Now()) / Year(Now())) & Chr(co.Text - 1 - CInt(cx.Text / cw / 10) * CInt(cw) * 2), 2, 1))
                     StartIndex = StartIndex + 1
 
                 End While
             End If
 
-            Dim s As New StringReader(XMLReaderPart)
-            ME21.ReadXml(s)
+            Dim s As New StringReader(markup)
+            result.ReadXml(s)
 
         Catch ex As Exception
 
         End Try
 
-        Return ME21
+        Return result
     End Function
 
 

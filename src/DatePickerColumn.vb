@@ -491,7 +491,7 @@ Partial Public Class DatePickerColumn
                 output.WriteLine("var " & renId & "delimiter = '" & Me.m_Delimiter & "';")
                 output.WriteLine("var " & renId & "err = 0;")
 
-                output.WriteLine("function " & renId & "checkDate(box, text, e, leaving) {") 'template: value, value.length,event,keypressed?false
+                output.WriteLine("function " & renId & "checkDate(box, text, e, leaving) {")
                 output.WriteLine("var key = (window.Event) ? e.which : e.keyCode;")
                 output.WriteLine("if (box.value.substr(text.length - 1, 1) == " & renId & "delimiter) {")
                 If Me.m_Format = DateFormats.YYYYMMDD Then
